@@ -1,0 +1,37 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Calls the running service over HTTP as a client does, and puts rows into its databases.
+Public Module Helpers
+    Public ReadOnly Url As String = If(Environment.GetEnvironmentVariable("SERVICE_URL"), "http://127.0.0.1:8080/Service.asmx")
+
+    ' Posts a form to a web method; answers the text of the XML answer.
+    Public Function Post(ByVal strMethod As String, ByVal ParamArray pairs() As String) As String
+        Dim form As New List(Of String)
+        For i As Integer = 0 To pairs.Length - 1 Step 2
+            form.Add(pairs(i) & "=" & Uri.EscapeDataString(pairs(i + 1)))
+        Next
+        Using client As New Net.WebClient()
+            client.Headers(Net.HttpRequestHeader.ContentType) = "application/x-www-form-urlencoded"
+            Return Xml.Linq.XDocument.Parse(client.UploadString(Url & "/" & strMethod, String.Join("&", form))).Root.Value
+        End Using
+    End Function
+
+    Public Function Run(ByVal strCmd As String, Optional ByVal strParam As String = "", Optional ByVal strKey As String = "test") As String
+        Return Post("ReturnValue", "Key", strKey, "Cmd", strCmd, "Param", strParam)
+    End Function
+
+    ' Runs statements in one of the service's databases (prs, psims, tfex, afet, html5, newcustomer).
+    Public Sub Sql(ByVal strDB As String, ByVal strSql As String)
+        Using conn As New MySql.Data.MySqlClient.MySqlConnection("server=127.0.0.1;user id=backend;password=backend;database=" & strDB)
+            conn.Open()
+            Call New MySql.Data.MySqlClient.MySqlCommand(strSql, conn).ExecuteNonQuery()
+        End Using
+    End Sub
+
+    ' Undoes the service's compression: Base64 text of GZip data.
+    Public Function Unzip(ByVal strText As String) As String
+        Using gz As New IO.Compression.GZipStream(New IO.MemoryStream(Convert.FromBase64String(strText)), IO.Compression.CompressionMode.Decompress)
+            Return New IO.StreamReader(gz, Text.Encoding.UTF8).ReadToEnd()
+        End Using
+    End Function
+End Module
