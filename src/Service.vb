@@ -2161,7 +2161,7 @@ Public Class Service
             Else
                 Dim fs As New System.IO.FileStream(GetPathInsideFolder(HttpContext.Current.Request.PhysicalApplicationPath & "StandardTheme\", NameTheme & ".xml"), IO.FileMode.Open, IO.FileAccess.Read)
                 iFileLen = fs.Length
-                ReDim sReturn(iFileLen)
+                ReDim sReturn(iFileLen - 1)
                 fs.Read(sReturn, 0, iFileLen)
                 fs.Close()
                 HttpContext.Current.Application("xml." & NameTheme) = sReturn
@@ -2184,7 +2184,7 @@ Public Class Service
             Else
                 Dim fs As New System.IO.FileStream(GetPathInsideFolder(HttpContext.Current.Request.PhysicalApplicationPath & "StandardTheme\", NameTheme & ".jpg"), IO.FileMode.Open, IO.FileAccess.Read)
                 iFileLen = fs.Length
-                ReDim sReturn(iFileLen)
+                ReDim sReturn(iFileLen - 1)
                 fs.Read(sReturn, 0, iFileLen)
                 fs.Close()
                 HttpContext.Current.Application("pic." & NameTheme) = sReturn
@@ -2208,7 +2208,7 @@ Public Class Service
             Else
                 Dim fs As New System.IO.FileStream(GetPathInsideFolder(HttpContext.Current.Request.PhysicalApplicationPath & "images\", NamePicture), IO.FileMode.Open, IO.FileAccess.Read)
                 iFileLen = fs.Length
-                ReDim sReturn(iFileLen)
+                ReDim sReturn(iFileLen - 1)
                 fs.Read(sReturn, 0, iFileLen)
                 fs.Close()
                 HttpContext.Current.Application(NamePicture) = sReturn
@@ -2259,7 +2259,7 @@ Public Class Service
             Else
                 Dim fs As New System.IO.FileStream(GetPathInsideFolder(HttpContext.Current.Request.PhysicalApplicationPath & "StandardTemplate\", strTemplateSize & NameTemplate & ".xml"), IO.FileMode.Open, IO.FileAccess.Read)
                 iFileLen = fs.Length
-                ReDim sReturn(iFileLen)
+                ReDim sReturn(iFileLen - 1)
                 fs.Read(sReturn, 0, iFileLen)
                 fs.Close()
                 HttpContext.Current.Application(strTemplate) = sReturn
