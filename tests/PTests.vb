@@ -1,0 +1,54 @@
+Public Class PTests
+    Private ReadOnly k As String = "PK" & Guid.NewGuid().ToString("N")
+
+    ' The first field of a query's first row (Helpers has no reading call).
+    Private Function Scalar(ByVal strSql As String) As String
+        Using conn As New MySql.Data.MySqlClient.MySqlConnection("server=127.0.0.1;user id=backend;password=backend;database=newcustomer")
+            conn.Open()
+            Return Convert.ToString(New MySql.Data.MySqlClient.MySqlCommand(strSql, conn).ExecuteScalar())
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub SmartAlertsAndTheirEmail()
+        Sql("newcustomer", "delete from tbl_smart_alert_email where user_id = 'puser1'; delete from tbl_smart_alert where user_id = 'puser1'; insert into tbl_smart_alert values ('puser1', 'PSYM1', 'Up', '2025-01-02 10:00'), ('puser1', 'PSYM1', 'Down', '2025-01-03 10:00')")
+        Assert.Equal("1", Run("0017", "puser1|p@x.com"))
+        Assert.Equal("p@x.com", Run("0016", "puser1"))
+        Assert.Equal("PSYM1|Down|2025-01-03 10:00:00^PSYM1|Up|2025-01-02 10:00:00", Run("0014", "puser1"))
+    End Sub
+
+    <Fact>
+    Public Sub MessageBoxKeepsThePlatform()
+        Sql("newcustomer", "delete from tbl_message_box where user_id = 'puser1'")
+        Assert.Equal("1", Run("0094", "puser1|sys|Hi|Hello|N||tok"))
+        Assert.Equal("1", Run("0097", "puser1|sys|Hi|Hello|N||tok"))
+        Assert.Equal("Android,iOS", Scalar("select group_concat(platform order by platform) from tbl_message_box where user_id = 'puser1' and title = 'Hi'"))
+    End Sub
+
+    <Fact>
+    Public Sub UsageLogsAreReadBackAndRequestsWritten()
+        Dim strToday = Now.ToString("yyyy-MM-dd")
+        Run("078", "PSYM1|2020|2020", k)
+        Assert.Contains(k & "|DividendAnalysis|PSYM1|" & strToday, Run("0146", strToday, k))
+        Run("0136", "MACD", k)
+        Assert.Contains(k & "|MACD|" & strToday, Run("0147", strToday, k))
+        Assert.True(CInt(Run("0048", "", k)) >= 5)
+        Assert.Equal("5", Scalar("select count(*) from tbl_log_request where key_auth = '" & k & "'"))
+    End Sub
+
+    <Fact>
+    Public Sub CassandraLogKeepsTheRequest()
+        Sql("html5", "replace into tbl_trans_authentication values ('puser1', 'pweb1')")
+        Assert.Equal("1", Post("Html5ReturnValue", "strUserId", "PUser1", "strSessionWebId", "pweb1", "strKeyAuth", k, "strCmd", "HTML097", "strParam", "x|y"))
+        Dim strFile = IO.Path.Combine(IO.Path.GetTempPath(), "cassandra-127.0.0.1", "log_request")
+        Assert.Contains(String.Join(vbTab, k, "puser1", "HTML097", "x|y"), IO.File.ReadAllText(strFile))
+    End Sub
+
+    <Fact>
+    Public Sub PartnerDataToday()
+        Sql("prs", "replace into tbl_stock (symbol, market, prior, open, high, low, last, volume, value, last_update) values ('PSYM1', 'SET', 10, 10, 11, 9, 10.5, 100, 1050, now()), ('PSYM2', 'SET', 5, 5, 5, 5, 5, 1, 5, now() - interval 2 day)")
+        Assert.StartsWith("PSYM1|10.00|10.00|11.00|9.00|10.50|100|1050.00|", Run("GARDALIO_003", "PSYM1|SET"))
+        Assert.Contains("PSYM1|", Run("GARDALIO_003"))
+        Assert.DoesNotContain("PSYM2|", Run("GARDALIO_003"))
+    End Sub
+End Class
