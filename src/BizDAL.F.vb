@@ -2,11 +2,11 @@ Partial Public Class BizDAL
 
     Private ReadOnly arrQuoteField() As String = {"symbol", "market", "sector", "prior", "open", "high", "low", "last", "change", "percent", "volume", "value", "last_update"}
 
-    ' Quotes (fields as arrQuoteField) of the stocks strWhere picks from tbl_stock s; with blnIsFin also last year's EPS, P/E, book value, P/BV.
+    ' Quotes (fields as arrQuoteField) of the stocks strWhere picks and orders from tbl_stock s; with blnIsFin also last year's EPS, P/E, book value, P/BV.
     Private Function QuoteList(ByVal strWhere As String, ByVal blnIsFin As Boolean, ByVal ParamArray args() As Object) As List(Of String())
         Return GetList("PRS", "select s.symbol, s.market, s.sector, s.prior, s.open, s.high, s.low, s.last, s.last-s.prior, round((s.last-s.prior)*100/s.prior,2), s.volume, s.value, s.last_update" &
             If(blnIsFin, ", f.eps, round(s.last/f.eps,2), f.book_value, round(s.last/f.book_value,2) from tbl_stock s left join psims.tbl_financial f on f.symbol=s.symbol and f.quarter=0 and f.year=(select max(year) from psims.tbl_financial where symbol=s.symbol and quarter=0)", " from tbl_stock s") &
-            " where " & strWhere & " order by s.symbol", args)
+            " where " & strWhere, args)
     End Function
 
     ' The plain form when db is Nothing.
@@ -28,17 +28,17 @@ Partial Public Class BizDAL
 
     ' Portfolio: the symbols joined by ",".
     Public Function GetSymbolPrice(ByVal strSymbols As String) As String
-        Return JoinRows(QuoteList("find_in_set(s.symbol,@p0)", False, strSymbols))
+        Return JoinRows(QuoteList("find_in_set(s.symbol,@p0) order by 1", False, strSymbols))
     End Function
 
     ' The stocks of an index (SET50, SET100, ...).
     Public Function GetPriceSET50SET100(ByVal strIndex As String) As String
-        Return JoinRows(QuoteList("s.symbol in (select symbol from tbl_index_member where index_symbol=@p0)", False, strIndex))
+        Return JoinRows(QuoteList("s.symbol in (select symbol from tbl_index_member where index_symbol=@p0) order by 1", False, strIndex))
     End Function
 
     ' The symbols joined by "," and those of a sector, with fundamentals when blnIsFin.
     Public Function GetPriceSETAdvance(ByVal strSymbols As String, ByVal strSector As String, ByVal blnIsFin As Boolean) As String
-        Return JoinRows(QuoteList("(find_in_set(s.symbol,@p0) or s.sector=@p1)", blnIsFin, strSymbols, strSector))
+        Return JoinRows(QuoteList("(find_in_set(s.symbol,@p0) or s.sector=@p1) order by 1", blnIsFin, strSymbols, strSector))
     End Function
 
     ' One field of a symbol's quote, named as in arrQuoteField.
