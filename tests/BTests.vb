@@ -1,14 +1,5 @@
 Public Class BTests
 
-    Private Shared Function Zip(ByVal s As String) As String
-        Dim ms As New IO.MemoryStream()
-        Using gz As New IO.Compression.GZipStream(ms, IO.Compression.CompressionMode.Compress)
-            Dim b = Text.Encoding.UTF8.GetBytes(s)
-            gz.Write(b, 0, b.Length)
-        End Using
-        Return Convert.ToBase64String(ms.ToArray())
-    End Function
-
     Private Shared Function Bytes(ByVal strMethod As String, ByVal strArg As String, ByVal strName As String) As String
         Return Text.Encoding.UTF8.GetString(Convert.FromBase64String(Post(strMethod, strArg, strName)))
     End Function

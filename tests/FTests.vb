@@ -1,15 +1,6 @@
 Public Class FTests
 
     ' Base64 of GZip, as a client sends it.
-    Private Shared Function Zip(ByVal s As String) As String
-        Dim ms As New IO.MemoryStream()
-        Using gz As New IO.Compression.GZipStream(ms, IO.Compression.CompressionMode.Compress)
-            Dim b = Text.Encoding.UTF8.GetBytes(s)
-            gz.Write(b, 0, b.Length)
-        End Using
-        Return Convert.ToBase64String(ms.ToArray())
-    End Function
-
     <Fact>
     Public Sub QuoteOfSymbolAndOfListAndSector()
         Sql("prs", "replace into tbl_stock (symbol, market, sector, prior, high, last, volume) values ('FSYM1','SET','FSECT',10,10.5,10.4,1000),('FSYM2','SET','FSECT',20,20,19.5,5)")

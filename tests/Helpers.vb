@@ -20,15 +20,24 @@ Public Module Helpers
         Return Post("ReturnValue", "Key", strKey, "Cmd", strCmd, "Param", strParam)
     End Function
 
-    ' Runs statements in one of the service's databases (prs, psims, tfex, afet, html5, newcustomer).
-    Public Sub Sql(ByVal strDB As String, ByVal strSql As String)
+    ' Runs statements in one of the service's databases (prs, psims, tfex, afet, html5, newcustomer); answers the first value read.
+    Public Function Sql(ByVal strDB As String, ByVal strSql As String) As String
         Using conn As New MySql.Data.MySqlClient.MySqlConnection("server=127.0.0.1;user id=backend;password=backend;database=" & strDB)
             conn.Open()
-            Call New MySql.Data.MySqlClient.MySqlCommand(strSql, conn).ExecuteNonQuery()
+            Return Convert.ToString(New MySql.Data.MySqlClient.MySqlCommand(strSql, conn).ExecuteScalar())
         End Using
-    End Sub
+    End Function
 
-    ' Undoes the service's compression: Base64 text of GZip data.
+    ' The service's compression: Base64 text of GZip data; Unzip undoes it.
+    Public Function Zip(ByVal strText As String) As String
+        Dim ms As New IO.MemoryStream()
+        Using gz As New IO.Compression.GZipStream(ms, IO.Compression.CompressionMode.Compress)
+            Dim b = Text.Encoding.UTF8.GetBytes(strText)
+            gz.Write(b, 0, b.Length)
+        End Using
+        Return Convert.ToBase64String(ms.ToArray())
+    End Function
+
     Public Function Unzip(ByVal strText As String) As String
         Using gz As New IO.Compression.GZipStream(New IO.MemoryStream(Convert.FromBase64String(strText)), IO.Compression.CompressionMode.Decompress)
             Return New IO.StreamReader(gz, Text.Encoding.UTF8).ReadToEnd()

@@ -2,13 +2,6 @@ Public Class PTests
     Private ReadOnly k As String = "PK" & Guid.NewGuid().ToString("N")
 
     ' The first field of a query's first row (Helpers has no reading call).
-    Private Function Scalar(ByVal strSql As String) As String
-        Using conn As New MySql.Data.MySqlClient.MySqlConnection("server=127.0.0.1;user id=backend;password=backend;database=newcustomer")
-            conn.Open()
-            Return Convert.ToString(New MySql.Data.MySqlClient.MySqlCommand(strSql, conn).ExecuteScalar())
-        End Using
-    End Function
-
     <Fact>
     Public Sub SmartAlertsAndTheirEmail()
         Sql("newcustomer", "delete from tbl_smart_alert_email where user_id = 'puser1'; delete from tbl_smart_alert where user_id = 'puser1'; insert into tbl_smart_alert values ('puser1', 'PSYM1', 'Up', '2025-01-02 10:00'), ('puser1', 'PSYM1', 'Down', '2025-01-03 10:00')")
@@ -22,7 +15,7 @@ Public Class PTests
         Sql("newcustomer", "delete from tbl_message_box where user_id = 'puser1'")
         Assert.Equal("1", Run("0094", "puser1|sys|Hi|Hello|N||tok"))
         Assert.Equal("1", Run("0097", "puser1|sys|Hi|Hello|N||tok"))
-        Assert.Equal("Android,iOS", Scalar("select group_concat(platform order by platform) from tbl_message_box where user_id = 'puser1' and title = 'Hi'"))
+        Assert.Equal("Android,iOS", Sql("newcustomer", "select group_concat(platform order by platform) from tbl_message_box where user_id = 'puser1' and title = 'Hi'"))
     End Sub
 
     <Fact>
@@ -33,7 +26,7 @@ Public Class PTests
         Run("0136", "MACD", k)
         Assert.Contains(k & "|MACD|" & strToday, Run("0147", strToday, k))
         Assert.True(CInt(Run("0048", "", k)) >= 5)
-        Assert.Equal("5", Scalar("select count(*) from tbl_log_request where key_auth = '" & k & "'"))
+        Assert.Equal("5", Sql("newcustomer", "select count(*) from tbl_log_request where key_auth = '" & k & "'"))
     End Sub
 
     <Fact>

@@ -1,12 +1,5 @@
 Public Class QTests
 
-    Private Shared Function Scalar(ByVal strDB As String, ByVal strSql As String) As String
-        Using conn As New MySql.Data.MySqlClient.MySqlConnection("server=127.0.0.1;user id=backend;password=backend;database=" & strDB)
-            conn.Open()
-            Return CStr(New MySql.Data.MySqlClient.MySqlCommand(strSql, conn).ExecuteScalar())
-        End Using
-    End Function
-
     <Fact>
     Public Sub OrderLife()
         Sql("newcustomer", "delete from tbl_trade_line_order where user_id = 'quser1'")
@@ -27,6 +20,6 @@ Public Class QTests
     Public Sub AcceptTerms()
         Sql("newcustomer", "delete from tbl_log_trade_line_accept_terms where user_id = 'quser2'")
         Assert.Equal("1", Unzip(Run("TRADE_LINE_0009", "quser2|Y")))
-        Assert.Equal("Y", Scalar("newcustomer", "select accept_flag from tbl_log_trade_line_accept_terms where user_id = 'quser2'"))
+        Assert.Equal("Y", Sql("newcustomer", "select accept_flag from tbl_log_trade_line_accept_terms where user_id = 'quser2'"))
     End Sub
 End Class
