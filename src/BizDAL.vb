@@ -616,7 +616,7 @@ Public Class BizDAL
     ' Quotes (fields as arrQuoteField) of the stocks strWhere picks and orders from tbl_stock s; with blnIsFin also last year's EPS, P/E, book value, P/BV.
     Private Function QuoteList(ByVal strWhere As String, ByVal blnIsFin As Boolean, ByVal ParamArray args() As Object) As List(Of String())
         Return GetList("PRS", "select s.symbol, s.market, s.sector, s.prior, s.open, s.high, s.low, s.last, s.last-s.prior, round((s.last-s.prior)*100/s.prior,2), s.volume, s.value, s.last_update" &
-            If(blnIsFin, ", f.eps, round(s.last/f.eps,2), f.book_value, round(s.last/f.book_value,2) from tbl_stock s left join psims.tbl_financial f on f.symbol=s.symbol and f.quarter=0 and f.year=(select max(year) from psims.tbl_financial where symbol=s.symbol and quarter=0)", " from tbl_stock s") &
+            If(blnIsFin, ", f.eps, round(s.last/f.eps,2), f.book_value, round(s.last/f.book_value,2) from tbl_stock s left join " & strDB_PSIMS_NAME & ".tbl_financial f on f.symbol=s.symbol and f.quarter=0 and f.year=(select max(year) from " & strDB_PSIMS_NAME & ".tbl_financial where symbol=s.symbol and quarter=0)", " from tbl_stock s") &
             " where " & strWhere, args)
     End Function
 
@@ -1048,7 +1048,7 @@ Public Class BizDAL
 
     ' Coming XDs ranked by dividend yield.
     Public Function GetXDRanking(ByVal intTop As Integer) As String
-        Return GetRows("PRS", "select d.symbol, d.xd_date, d.dps, s.last, round(d.dps*100/s.last,2) from psims.tbl_dividend d join tbl_stock s on s.symbol=d.symbol where d.xd_date>=curdate() order by 5 desc, 1 limit @p0", intTop)
+        Return GetRows("PRS", "select d.symbol, d.xd_date, d.dps, s.last, round(d.dps*100/s.last,2) from " & strDB_PSIMS_NAME & ".tbl_dividend d join tbl_stock s on s.symbol=d.symbol where d.xd_date>=curdate() order by 5 desc, 1 limit @p0", intTop)
     End Function
 
     ' F-score (or G-score when strScore is G) ranking of a quarter.
@@ -1266,20 +1266,20 @@ Public Class BizDAL
             q.Clear() : q.Add({strSymbol, b(1), b(2), b(3), b(4), b(5), Now.ToString("yyyy-MM-dd HH:mm:ss")})
         Next
         Dim s = If(q.Count = 0, {"", ""}, {q(0)(6), JoinRows(q)})
-        Return If(f(0), s(0), "") & "~" & If(f(1), s(1), "") & "~" & If(f(2), JoinRows(lst), "")
+        Return If(f(0), s(0), "") & "~" & If(f(1), s(1), "") & "~" & If(f(2), JoinRows(lst), "") & "~" & If(f(3), NewsList(strSymbol, 50, "", False, 3, ""), "")
     End Function
 
     Public Function GetGraphNormalData_ImproveCache(ByVal strSymbol As String, ByVal strStart As String, ByVal strEnd As String, ByVal strPeriod As String, ByVal strSector As String, ByVal strnumseq As String, ByVal strnumrecord As String, ByVal intGroup As Integer, ByVal blnIscharURL As Boolean, ByVal IsHTMLLastUpdated As Boolean, ByVal blnIsHTMLquoteData As Boolean, ByVal blnIsHTMLGraphData As Boolean, ByVal ParamArray rest() As Object) As String
-        Return Graph(strSymbol, strStart, strEnd, strPeriod, {IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData}, False)
+        Return Graph(strSymbol, strStart, strEnd, strPeriod, {IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, CBool(rest(0))}, False)
     End Function
 
     Public Function GetGraphNormalData_ImproveCacheDummy(ByVal strSymbol As String, ByVal strStart As String, ByVal strEnd As String, ByVal strPeriod As String, ByVal strSector As String, ByVal strnumseq As String, ByVal strnumrecord As String, ByVal intGroup As Integer, ByVal blnIscharURL As Boolean, ByVal IsHTMLLastUpdated As Boolean, ByVal blnIsHTMLquoteData As Boolean, ByVal blnIsHTMLGraphData As Boolean, ByVal ParamArray rest() As Object) As String
-        Return Graph(strSymbol, strStart, strEnd, strPeriod, {IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData}, True)
+        Return Graph(strSymbol, strStart, strEnd, strPeriod, {IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, CBool(rest(0))}, True)
     End Function
 
     ' Made-up daily graph of the last year.
     Public Function GetGraphNormalDummyData(ByVal strSymbol As String, ByVal strPeriod As String) As String
-        Return Graph(strSymbol, Today.AddYears(-1).ToString("yyyy-MM-dd"), Today.ToString("yyyy-MM-dd"), strPeriod, {True, True, True}, True)
+        Return Graph(strSymbol, Today.AddYears(-1).ToString("yyyy-MM-dd"), Today.ToString("yyyy-MM-dd"), strPeriod, {True, True, True, True}, True)
     End Function
 
     Public Function GetGraphCommandList() As String

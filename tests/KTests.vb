@@ -9,12 +9,14 @@ Public Class KTests
         Prices("KSYM1", "('KSYM1','2024-01-01',10,12,9,11,100),('KSYM1','2024-01-02',11,15,10,14,200),('KSYM1','2024-01-08',14,16,13,15,300),('KSYM1','2024-01-09',15,15.5,11,12,400)")
         Sql("prs", "replace into tbl_stock (symbol,open,high,low,last,volume,last_update) values ('KSYM1',15,15.5,11,12,400,'2024-01-09 16:30:00')")
         Dim p = "KSYM1|2024-01-01|2024-01-31|{0}|||2|0|true|true|true|true|false"
-        Assert.Equal("2024-01-09 16:30:00~KSYM1|15.00|15.50|11.00|12.00|400|2024-01-09 16:30:00~2024-01-01|10.00|15.00|9.00|14.00|300^2024-01-08|14.00|16.00|11.00|12.00|700", Run("007", String.Format(p, "W")))
+        Assert.Equal("2024-01-09 16:30:00~KSYM1|15.00|15.50|11.00|12.00|400|2024-01-09 16:30:00~2024-01-01|10.00|15.00|9.00|14.00|300^2024-01-08|14.00|16.00|11.00|12.00|700~", Run("007", String.Format(p, "W")))
         Dim strDay = Run("007", String.Format(p, "D")).Split("~"c)(2)
         Assert.StartsWith("2024-01-01|10.00|12.00|9.00|11.00|100^2024-01-02|", strDay)
         Dim strFake = Run("007A", String.Format(p, "D")).Split("~"c)(2)
         Assert.Equal(4, strFake.Split("^"c).Length)
         Assert.NotEqual(strDay, strFake)
+        Sql("psims", "replace into tbl_news (news_id,news_date,symbol,source,headline) values (9701,now(),'KSYM1','K','KSYM1 news')")
+        Assert.EndsWith("|KSYM1|K|KSYM1 news", Run("007", String.Format(p, "D").Replace("false", "true")))
     End Sub
 
     <Fact>
