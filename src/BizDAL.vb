@@ -81,8 +81,9 @@ Public Class BizDAL
         End Using
     End Function
 
-    ' The same through a connection that the caller holds.
+    ' The same through a connection that the caller holds; the plain form when it holds none.
     Public Function GetList(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strDB As String, ByVal strSql As String, ByVal ParamArray args() As Object) As List(Of String())
+        If db Is Nothing Then Return GetList(strDB, strSql, args)
         Dim lst As New List(Of String())
         Try
             Using rdr = db.Execute(DBSetting(strDB, "NAME"), strSql, args)
@@ -107,6 +108,10 @@ Public Class BizDAL
 
     Public Function GetRows(ByVal strDB As String, ByVal strSql As String, ByVal ParamArray args() As Object) As String
         Return JoinRows(GetList(strDB, strSql, args))
+    End Function
+
+    Public Function GetRows(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strDB As String, ByVal strSql As String, ByVal ParamArray args() As Object) As String
+        Return JoinRows(GetList(db, strDB, strSql, args))
     End Function
 
     ' Runs a statement; answers the number of rows it changed, as text.
@@ -488,13 +493,7 @@ Public Class BizDAL
 
     ' Sections joined by "~": time now, brokers, products, the user's (Param 0) mobile settings.
     Public Function GetInitialDataNew(ByVal vValue As String()) As String
-        Dim strNow As String = ""
-        Try
-            strNow = GetCurrentDateTime()
-        Catch ex As Exception
-            DetectErrorMsg(ex, System.Reflection.MethodBase.GetCurrentMethod.ToString() & " : " & ex.Message)
-        End Try
-        Return String.Join("~", strNow, GetBrokerList(), GetProductServices(), GetInitialMobileConfig(vValue(0)))
+        Return String.Join("~", GetCurrentDateTime(), GetBrokerList(), GetProductServices(), GetInitialMobileConfig(vValue(0)))
     End Function
 
     ' ==== E. News, IR and video ====
@@ -620,11 +619,6 @@ Public Class BizDAL
             " where " & strWhere, args)
     End Function
 
-    ' The plain form when db is Nothing.
-    Private Function Via(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strDB As String, ByVal strSql As String, ByVal ParamArray args() As Object) As List(Of String())
-        Return If(db Is Nothing, GetList(strDB, strSql, args), GetList(db, strDB, strSql, args))
-    End Function
-
     Public Function GetPriceSET(ByVal strSymbol As String) As String
         Return JoinRows(QuoteList("s.symbol=@p0", False, strSymbol))
     End Function
@@ -683,8 +677,8 @@ Public Class BizDAL
 
     ' Company names, then best bids and offers by level: bid volume, bid, offer, offer volume; ten levels when asked, else three.
     Public Function GetBidOfferSETNew(ByVal strSymbol As String, ByVal clsPrs As TorneRel.Libraries.Database.MySQL, ByVal clsPsims As TorneRel.Libraries.Database.MySQL, ByVal blnIsTenLevel As Boolean) As String
-        Dim lst = Via(clsPsims, "PSIMS", "select symbol, name_en, name_th from tbl_company where symbol=@p0", strSymbol)
-        lst.AddRange(Via(clsPrs, "PRS", "select level, max(if(side='B',volume,null)), max(if(side='B',price,null)), max(if(side='S',price,null)), max(if(side='S',volume,null)) from tbl_bid_offer where symbol=@p0 and level<=@p1 group by level order by level", strSymbol, If(blnIsTenLevel AndAlso bSupportBidOfferSet10Spread, 10, 3)))
+        Dim lst = GetList(clsPsims, "PSIMS", "select symbol, name_en, name_th from tbl_company where symbol=@p0", strSymbol)
+        lst.AddRange(GetList(clsPrs, "PRS", "select level, max(if(side='B',volume,null)), max(if(side='B',price,null)), max(if(side='S',price,null)), max(if(side='S',volume,null)) from tbl_bid_offer where symbol=@p0 and level<=@p1 group by level order by level", strSymbol, If(blnIsTenLevel AndAlso bSupportBidOfferSet10Spread, 10, 3)))
         Return JoinRows(lst)
     End Function
 
@@ -699,7 +693,7 @@ Public Class BizDAL
 
     ' An index's quote with the number of its market's stocks up, down and unchanged.
     Private Function MarketSummary(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strMarket As String) As String
-        Return JoinRows(Via(db, "PRS", "select i.symbol, i.last, i.last-i.prior, round((i.last-i.prior)*100/i.prior,2), i.high, i.low, i.volume, i.value, sum(s.last>s.prior), sum(s.last<s.prior), sum(s.last=s.prior) from tbl_index i left join tbl_stock s on s.market=i.symbol where i.symbol=@p0 group by i.symbol", strMarket))
+        Return GetRows(db, "PRS", "select i.symbol, i.last, i.last-i.prior, round((i.last-i.prior)*100/i.prior,2), i.high, i.low, i.volume, i.value, sum(s.last>s.prior), sum(s.last<s.prior), sum(s.last=s.prior) from tbl_index i left join tbl_stock s on s.market=i.symbol where i.symbol=@p0 group by i.symbol", strMarket)
     End Function
 
     Public Function GetSETData(ByVal m_clsTmp_mysql As TorneRel.Libraries.Database.MySQL) As String
@@ -719,16 +713,16 @@ Public Class BizDAL
     End Function
 
     Public Function GetSymbolType(ByVal strSymbol As String, ByVal clsPrs As TorneRel.Libraries.Database.MySQL, ByVal clsPsims As TorneRel.Libraries.Database.MySQL) As String
-        Return JoinRows(Via(clsPrs, "PRS", "select sec_type from tbl_stock where symbol=@p0", strSymbol))
+        Return GetRows(clsPrs, "PRS", "select sec_type from tbl_stock where symbol=@p0", strSymbol)
     End Function
 
     ' Symbols starting with strPrefix.
     Public Function GetDictSymbol(ByVal strPrefix As String, ByVal m_clsTmp_mysql As TorneRel.Libraries.Database.MySQL) As String
-        Return JoinRows(Via(m_clsTmp_mysql, "PRS", "select symbol, market, sec_type from tbl_stock where symbol like concat(@p0,'%') order by symbol", strPrefix))
+        Return GetRows(m_clsTmp_mysql, "PRS", "select symbol, market, sec_type from tbl_stock where symbol like concat(@p0,'%') order by symbol", strPrefix)
     End Function
 
     Public Function GetSymbolTORU_2016(ByVal m_clsTmp_mysql As TorneRel.Libraries.Database.MySQL) As String
-        Return JoinRows(Via(m_clsTmp_mysql, "AFET", "select symbol from tbl_symbol_toru order by symbol"))
+        Return GetRows(m_clsTmp_mysql, "AFET", "select symbol from tbl_symbol_toru order by symbol")
     End Function
 
     Public Function GetDefaultSymbol() As String
@@ -737,7 +731,7 @@ Public Class BizDAL
 
     ' The warrants on the underlying symbols of the Param, with their quotes and terms.
     Public Function GetWarrant(ByVal vValue() As String, ByVal m_clsTmp_mysql As TorneRel.Libraries.Database.MySQL, ByVal clsMySQLPSIMS As TorneRel.Libraries.Database.MySQL) As String
-        Return JoinRows(Via(m_clsTmp_mysql, "PRS", "select w.symbol, w.underlying, s.last, s.last-s.prior, s.volume, w.exercise_price, w.exercise_ratio, w.expire_date, u.last from tbl_warrant w left join tbl_stock s on s.symbol=w.symbol left join tbl_stock u on u.symbol=w.underlying where find_in_set(w.underlying,@p0) order by w.symbol", String.Join(",", vValue)))
+        Return GetRows(m_clsTmp_mysql, "PRS", "select w.symbol, w.underlying, s.last, s.last-s.prior, s.volume, w.exercise_price, w.exercise_ratio, w.expire_date, u.last from tbl_warrant w left join tbl_stock s on s.symbol=w.symbol left join tbl_stock u on u.symbol=w.underlying where find_in_set(w.underlying,@p0) order by w.symbol", String.Join(",", vValue))
     End Function
 
     ' The last odd-lot (under 100 shares) trade of each symbol.
@@ -759,12 +753,6 @@ Public Class BizDAL
     Private Const IndexChgCols As String = "symbol,prior,last,last-prior,round((last-prior)*100/prior,2)"
     Private Const IndexCols As String = IndexChgCols & ",open,high,low,volume,value"
 
-    ' Through the caller's PRS connection, or a new one when it has none.
-    Private Function PrsRows(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strSql As String, ByVal ParamArray args() As Object) As String
-        If db Is Nothing Then Return GetRows("PRS", strSql, args)
-        Return JoinRows(GetList(db, "PRS", strSql, args))
-    End Function
-
     ' A query over tbl_index i, kept to the main indices in the order of the settings.
     Private Function MainIndexRows(ByVal strSql As String, ByVal ParamArray args() As Object) As String
         Return GetRows("PRS", strSql & " where i.symbol in (" & strMainIndex & ") order by field(i.symbol," & strMainIndex & ")", args)
@@ -780,12 +768,12 @@ Public Class BizDAL
 
     ' Index rows of the sectors or industries (strCol) of the stocks whose strFilterCol is strValue ("" for all).
     Private Function GroupIndexRows(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strCol As String, ByVal strFilterCol As String, ByVal strValue As String) As String
-        Return PrsRows(db, "select " & IndexCols & " from tbl_index where symbol in (select " & strCol & " from tbl_stock where @p0 in (''," & strFilterCol & ")) order by 1", strValue)
+        Return GetRows(db, "PRS", "select " & IndexCols & " from tbl_index where symbol in (select " & strCol & " from tbl_stock where @p0 in (''," & strFilterCol & ")) order by 1", strValue)
     End Function
 
     ' Per sector or industry: stocks, advancing, declining, unchanged, volume, value.
     Private Function StockSummary(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strCol As String) As String
-        Return PrsRows(db, "select " & strCol & ",count(*),sum(last>prior),sum(last<prior),sum(last=prior),sum(volume),sum(value) from tbl_stock group by 1 order by 1")
+        Return GetRows(db, "PRS", "select " & strCol & ",count(*),sum(last>prior),sum(last<prior),sum(last=prior),sum(volume),sum(value) from tbl_stock group by 1 order by 1")
     End Function
 
     ' strKind: I index, X exchange rate, C commodity.
@@ -846,7 +834,7 @@ Public Class BizDAL
     End Function
 
     Public Function GetSymbolImpactSET(ByVal strSymbol As String, ByVal clsPrsL1 As TorneRel.Libraries.Database.MySQL) As String
-        Return PrsRows(clsPrsL1, ImpactSql("symbol,round(impact,2)", "where symbol=@p1"), "SET", strSymbol)
+        Return GetRows(clsPrsL1, "PRS", ImpactSql("symbol,round(impact,2)", "where symbol=@p1"), "SET", strSymbol)
     End Function
 
     ' Every member's impact on the index strIndex, the largest first.
@@ -1096,23 +1084,18 @@ Public Class BizDAL
 
     ' ==== J. TFEX and AFET derivatives ====
 
-    ' Through the connection when there is one, else the plain form.
-    Private Function ListVia(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strDB As String, ByVal strSql As String, ByVal ParamArray args() As Object) As List(Of String())
-        Return If(db Is Nothing, GetList(strDB, strSql, args), GetList(db, strDB, strSql, args))
-    End Function
-
     ' Quotes of the listed series, in the order asked.
     Private Function Quote(ByVal strDB As String, ByVal strSymbols As String) As String
         Return GetRows(strDB, "select symbol, prior, open, high, low, last, last - prior, round((last - prior) * 100 / prior, 2), settle, volume, oi, last_update from tbl_series where find_in_set(symbol, @p0) order by find_in_set(symbol, @p0)", strSymbols)
     End Function
 
     Private Function BidOffer(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strDB As String, ByVal strSymbol As String, ByVal intLevels As Integer) As String
-        Return JoinRows(ListVia(db, strDB, "select side, level, price, volume from tbl_bid_offer where symbol = @p0 and level <= @p1 order by side, level", strSymbol, intLevels))
+        Return GetRows(db, strDB, "select side, level, price, volume from tbl_bid_offer where symbol = @p0 and level <= @p1 order by side, level", strSymbol, intLevels)
     End Function
 
     ' The underlying index's or stock's symbol, last price and change.
     Private Function UnderlyingQuote(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strSymbol As String) As List(Of String())
-        Return ListVia(db, "PRS", "select symbol, last, last - prior from tbl_index where symbol = @p0 union all select symbol, last, last - prior from tbl_stock where symbol = @p0", strSymbol)
+        Return GetList(db, "PRS", "select symbol, last, last - prior from tbl_index where symbol = @p0 union all select symbol, last, last - prior from tbl_stock where symbol = @p0", strSymbol)
     End Function
 
     ' The 20 most active series by volume, or as asked by OI, GAIN or LOSS.
@@ -1152,7 +1135,7 @@ Public Class BizDAL
 
     ' The three best bids and offers, then the underlying's quote.
     Public Function GetBidOfferTFEXNew(ByVal strSymbol As String, ByVal clsTFEXL1 As TorneRel.Libraries.Database.MySQL, ByVal clsPrs As TorneRel.Libraries.Database.MySQL) As String
-        Dim lst = ListVia(clsTFEXL1, "TFEX", "select underlying from tbl_series where symbol = @p0", strSymbol)
+        Dim lst = GetList(clsTFEXL1, "TFEX", "select underlying from tbl_series where symbol = @p0", strSymbol)
         Return BidOffer(clsTFEXL1, "TFEX", strSymbol, 3) & "~" & JoinRows(UnderlyingQuote(clsPrs, If(lst.Count > 0, lst(0)(0), "")))
     End Function
 
@@ -1166,7 +1149,7 @@ Public Class BizDAL
 
     ' The latest strDays daily prices of a series, newest first.
     Public Function GetDailyPriceTFEX(ByVal m_mySql As TorneRel.Libraries.Database.MySQL, ByVal strSymbol As String, ByVal strDays As String) As String
-        Return JoinRows(ListVia(m_mySql, "TFEX", "select trade_date, open, high, low, close, volume, oi from tbl_daily_price where symbol = @p0 order by trade_date desc limit @p1", strSymbol, CInt(strDays)))
+        Return GetRows(m_mySql, "TFEX", "select trade_date, open, high, low, close, volume, oi from tbl_daily_price where symbol = @p0 order by trade_date desc limit @p1", strSymbol, CInt(strDays))
     End Function
 
     ' Calls and puts of an underlying side by side, by expiry and strike.
@@ -1558,18 +1541,12 @@ Public Class BizDAL
 
     Public strFundFactSheetUrl As String
 
-    ' Rows of a PSIMS query, through the caller's connection when it hands one.
-    Private Function FundRows(ByVal db As TorneRel.Libraries.Database.MySQL, ByVal strSql As String) As String
-        If db Is Nothing Then Return GetRows("PSIMS", strSql)
-        Return JoinRows(GetList(db, "PSIMS", strSql))
-    End Function
-
     Public Function GetFundBrokerList(ByVal db As TorneRel.Libraries.Database.MySQL) As String
-        Return FundRows(db, "select distinct broker from tbl_fund order by broker")
+        Return GetRows(db, "PSIMS", "select distinct broker from tbl_fund order by broker")
     End Function
 
     Public Function GetFundCategory(ByVal db As TorneRel.Libraries.Database.MySQL) As String
-        Return FundRows(db, "select distinct category from tbl_fund order by category")
+        Return GetRows(db, "PSIMS", "select distinct category from tbl_fund order by category")
     End Function
 
     ' A fund's NAV by date from strFromDate ("" for all); only the newest when blnUpdate.
