@@ -873,6 +873,9 @@ Public Class BizDAL
 
     ' ==== H. Market status, trading calendar, symbol lists and trade summaries ====
 
+    ' Open of the first day, highest high, lowest low and close of the last day of the daily rows grouped.
+    Private Const BarCols As String = "substring_index(group_concat(open order by trade_date),',',1),max(high),min(low),substring_index(group_concat(close order by trade_date desc),',',1)"
+
     Private Const TradingSessionSql As String = "select market,session,start_time,end_time from tbl_trading_session"
 
     ' Rows of strSql for the markets listed in strMarkets ("SET,TFEX"; "" for all).
@@ -933,8 +936,7 @@ Public Class BizDAL
 
     ' A symbol's daily prices summed by quarter: year, quarter, open, high, low, close, volume, value.
     Public Function GetStockQuarter(ByVal strSymbol As String, ByVal strFromYear As String, ByVal strToYear As String, ByVal strQuarter As String) As String
-        Return GetRows("PRS", "select year(trade_date),quarter(trade_date),substring_index(group_concat(open order by trade_date),',',1),max(high),min(low)," &
-            "substring_index(group_concat(close order by trade_date desc),',',1),sum(volume),sum(value) from tbl_daily_price where symbol=@p0 " &
+        Return GetRows("PRS", "select year(trade_date),quarter(trade_date)," & BarCols & ",sum(volume),sum(value) from tbl_daily_price where symbol=@p0 " &
             "and year(trade_date) between @p1 and @p2 and @p3 in ('',quarter(trade_date)) group by 1,2 order by 1,2", strSymbol, strFromYear, strToYear, strQuarter)
     End Function
 
@@ -1240,7 +1242,7 @@ Public Class BizDAL
         Dim k = "trade_date", c = "select symbol,open,high,low,last,volume,last_update from tbl_"
         If UCase(Left(strPeriod, 1)) = "W" Then k = "yearweek(trade_date,3)"
         If UCase(Left(strPeriod, 1)) = "M" Then k = "extract(year_month from trade_date)"
-        Dim lst = GetList("PRS", "select min(trade_date),substring_index(group_concat(open order by trade_date),',',1),max(high),min(low),substring_index(group_concat(close order by trade_date desc),',',1),sum(volume) from tbl_daily_price where symbol=@p0 and trade_date between @p1 and @p2 group by " & k & " order by 1", strSymbol, strStart, strEnd)
+        Dim lst = GetList("PRS", "select min(trade_date)," & BarCols & ",sum(volume) from tbl_daily_price where symbol=@p0 and trade_date between @p1 and @p2 group by " & k & " order by 1", strSymbol, strStart, strEnd)
         Dim q = If(blnFake, New List(Of String()), GetList("PRS", c & "stock where symbol=@p0 union all " & c & "index where symbol=@p0", strSymbol)), rnd As New Random, p As Double = 10 + rnd.Next(90)
         For Each b In If(blnFake, lst, New List(Of String()))
             Dim o = p
