@@ -126,6 +126,15 @@ Public Class BizDAL
         End Try
     End Function
 
+    ' Writes a row with the time now into a NEWCUSTOMER log table; answers the rows written.
+    Private Function LogRow(ByVal strTable As String, ByVal strCols As String, ByVal ParamArray args() As Object) As String
+        Dim strValues As String = ""
+        For i As Integer = 0 To args.Length - 1
+            strValues &= "@p" & i & ", "
+        Next
+        Return ExecSql("NEWCUSTOMER", "insert into " & strTable & " (" & strCols & ", log_time) values (" & strValues & "now())", args)
+    End Function
+
     Public Function CheckContainsBlockCmd(ByVal Cmd As String) As Boolean
         Return Array.IndexOf(strBlockCmd.Split(";"c), Cmd) >= 0
     End Function
@@ -148,7 +157,7 @@ Public Class BizDAL
     Public Function KeepLogWhoRequestSmartWsByteLength(ByVal Key As String, ByVal Cmd As String, ByVal Param As String) As Boolean
         Dim intLength As Integer = Text.Encoding.UTF8.GetByteCount(If(Param, ""))
         If Not IsNumeric(strMaxRequestLength) OrElse intLength <= CInt(strMaxRequestLength) Then Return False
-        ExecSql("NEWCUSTOMER", "insert into tbl_log_request_length (key_auth, cmd, byte_length, log_time) values (@p0, @p1, @p2, now())", Key, Cmd, intLength)
+        LogRow("tbl_log_request_length", "key_auth, cmd, byte_length", Key, Cmd, intLength)
         Return True
     End Function
 
@@ -157,11 +166,11 @@ Public Class BizDAL
     End Sub
 
     Public Sub KeepLogUserInterestSymbol(ByVal Key As String, ByVal eFeature As FeatureType, ByVal strSymbol As String)
-        ExecSql("NEWCUSTOMER", "insert into tbl_log_user_interest_symbol (key_auth, feature, symbol, log_time) values (@p0, @p1, @p2, now())", Key, eFeature.ToString(), strSymbol)
+        LogRow("tbl_log_user_interest_symbol", "key_auth, feature, symbol", Key, eFeature.ToString(), strSymbol)
     End Sub
 
     Public Sub UpdateSuperiorLog(ByVal Key As String, ByVal intCode As Integer)
-        ExecSql("NEWCUSTOMER", "insert into tbl_log_superior (key_auth, code, log_time) values (@p0, @p1, now())", Key, intCode)
+        LogRow("tbl_log_superior", "key_auth, code", Key, intCode)
     End Sub
 
     ' ==== B. Utility commands and file web methods ====
@@ -552,7 +561,7 @@ Public Class BizDAL
     End Function
 
     Public Function StampLogNews(ByVal strUserId As String, ByVal strNewsId As String, ByVal strSymbol As String, ByVal strSource As String, ByVal strParam4 As String) As String
-        Return ExecSql("NEWCUSTOMER", "insert into tbl_log_news (user_id, news_id, symbol, source, log_time) values (@p0, @p1, @p2, @p3, now())", strUserId, strNewsId, strSymbol, strSource)
+        Return LogRow("tbl_log_news", "user_id, news_id, symbol, source", strUserId, strNewsId, strSymbol, strSource)
     End Function
 
     ' Listed companies with an IR page: the one asked, or all when "".
@@ -1676,15 +1685,6 @@ Public Class BizDAL
 
     Private Const ALERT As String = "select symbol, message, alert_time from tbl_smart_alert where user_id = @p0"
 
-    ' Inserts args into strCols of a NEWCUSTOMER table, with log_time now.
-    Private Function LogRow(ByVal strTable As String, ByVal strCols As String, ByVal ParamArray args() As Object) As String
-        Dim strValues As String = ""
-        For i As Integer = 0 To args.Length - 1
-            strValues &= "@p" & i & ", "
-        Next
-        Return ExecSql("NEWCUSTOMER", "insert into " & strTable & " (" & strCols & ", log_time) values (" & strValues & "now())", args)
-    End Function
-
     ' The alerts sent to a user, newest first.
     Public Function GetSmartAlert(ByVal strUserId As String) As String
         Return GetRows("NEWCUSTOMER", ALERT & " order by alert_time desc", strUserId)
@@ -1818,7 +1818,7 @@ Public Class BizDAL
     End Function
 
     Public Function KeepLogTradeLineOrderAcceptTerms(ByVal strUserId As String, ByVal strAccept As String) As String
-        Return ExecSql("NEWCUSTOMER", "insert into tbl_log_trade_line_accept_terms (user_id, accept_flag, log_time) values (@p0, @p1, now())", strUserId, strAccept)
+        Return LogRow("tbl_log_trade_line_accept_terms", "user_id, accept_flag", strUserId, strAccept)
     End Function
 
 End Class
