@@ -42,9 +42,9 @@ CREATE TABLE IF NOT EXISTS tfex.tbl_daily_price (symbol VARCHAR(30), trade_date 
   low DECIMAL(12,2), close DECIMAL(12,2), volume BIGINT, oi BIGINT, PRIMARY KEY (symbol, trade_date));
 
 -- Users and web sessions.
-CREATE TABLE IF NOT EXISTS newcustomer.tbl_user (user_id VARCHAR(50) PRIMARY KEY, password VARCHAR(100), full_name VARCHAR(200),
+CREATE TABLE IF NOT EXISTS newcustomer.tbl_user (user_id VARCHAR(50) PRIMARY KEY, password VARCHAR(100) COLLATE utf8mb4_nopad_bin, full_name VARCHAR(200),
   email VARCHAR(200), subscribe_code VARCHAR(50), expire_date DATE, nick_name VARCHAR(100));
-CREATE TABLE IF NOT EXISTS html5.tbl_trans_authentication (user_id VARCHAR(50) PRIMARY KEY, session_web_id VARCHAR(100));
+CREATE TABLE IF NOT EXISTS html5.tbl_trans_authentication (user_id VARCHAR(50) PRIMARY KEY, session_web_id VARCHAR(100) COLLATE utf8mb4_nopad_bin);
 
 -- Logs.
 CREATE TABLE IF NOT EXISTS newcustomer.temp_log_user (user_id VARCHAR(100), symbol VARCHAR(20), period VARCHAR(10), start_date DATE,
@@ -124,7 +124,6 @@ CREATE TABLE IF NOT EXISTS tfex.tbl_trade_log (id INT AUTO_INCREMENT PRIMARY KEY
   price DECIMAL(12,2), volume BIGINT, side CHAR(1));
 CREATE TABLE IF NOT EXISTS tfex.tbl_contract (underlying VARCHAR(20) PRIMARY KEY, multiplier DECIMAL(12,2),
   initial_margin DECIMAL(12,2), maintenance_margin DECIMAL(12,2));
-CREATE TABLE IF NOT EXISTS tfex.tbl_market_status (market VARCHAR(20) PRIMARY KEY, status VARCHAR(20), last_update DATETIME);
 CREATE TABLE IF NOT EXISTS afet.tbl_series (symbol VARCHAR(30) PRIMARY KEY, prior DECIMAL(12,2), open DECIMAL(12,2),
   high DECIMAL(12,2), low DECIMAL(12,2), last DECIMAL(12,2), settle DECIMAL(12,2), volume BIGINT, oi BIGINT, last_update DATETIME);
 CREATE TABLE IF NOT EXISTS afet.tbl_bid_offer LIKE tfex.tbl_bid_offer;

@@ -136,7 +136,7 @@ Public Class BizDAL
     End Function
 
     Public Function CheckContainsBlockCmd(ByVal Cmd As String) As Boolean
-        Return Array.IndexOf(strBlockCmd.Split(";"c), Cmd) >= 0
+        Return Array.IndexOf(strBlockCmd.Split(";"c), Cmd.Replace("#", "")) >= 0
     End Function
 
     Public Sub DebugLog(ByVal Key As String, ByVal Cmd As String, ByVal Param As String)
@@ -321,29 +321,29 @@ Public Class BizDAL
         Return ExecSql("HTML5", "delete from tbl_trans_authentication where user_id = @p0", strUserId)
     End Function
 
-    ' The user's i2Trade accounts (broker, account, type) while the subscription runs; "%" matches any.
+    ' The user's i2Trade accounts (broker, account, type) while the subscription runs; Nothing matches any.
     Private Function I2TradeAccounts(ByVal strUserId As String, ByVal strBroker As String, ByVal strType As String, ByVal strAccount As String) As List(Of String())
-        Return GetList("NEWCUSTOMER", "select broker_id, account_no, account_type from tbl_i2trade_account join tbl_user using (user_id) where user_id = @p0 and broker_id like @p1 and account_type like @p2 and account_no like @p3 and expire_date >= curdate() order by account_no", strUserId, strBroker, strType, strAccount)
+        Return GetList("NEWCUSTOMER", "select broker_id, account_no, account_type from tbl_i2trade_account join tbl_user using (user_id) where user_id = @p0 and broker_id = ifnull(@p1, broker_id) and account_type = ifnull(@p2, account_type) and account_no = ifnull(@p3, account_no) and expire_date >= curdate() order by account_no", strUserId, strBroker, strType, strAccount)
     End Function
 
     Public Function GetUserAccount_i2Trade(ByVal strUserId As String) As String
-        Return JoinRows(I2TradeAccounts(strUserId, "%", "%", "%"))
+        Return JoinRows(I2TradeAccounts(strUserId, Nothing, Nothing, Nothing))
     End Function
 
     Public Function GetUserAccount_i2Trade_Real(ByVal strUserId As String, ByVal strBroker As String) As String
-        Return JoinRows(I2TradeAccounts(strUserId, strBroker, "REAL", "%"))
+        Return JoinRows(I2TradeAccounts(strUserId, strBroker, "REAL", Nothing))
     End Function
 
     Public Function GetUserAccounti2TradeNew(ByVal strUserId As String, ByVal strBroker As String) As String
-        Return JoinRows(I2TradeAccounts(strUserId, strBroker, "%", "%"))
+        Return JoinRows(I2TradeAccounts(strUserId, strBroker, Nothing, Nothing))
     End Function
 
     Public Function GetAuthen_i2Trade_ForLaunch(ByVal strUserId As String, ByVal strAccount As String) As String
-        Return CStr(I2TradeAccounts(strUserId, "%", "%", strAccount).Count)
+        Return CStr(I2TradeAccounts(strUserId, Nothing, Nothing, strAccount).Count)
     End Function
 
     Public Function VertifyHTML5i2Trade(ByVal strUserId As String) As String
-        Return CStr(I2TradeAccounts(strUserId, "%", "%", "%").Count)
+        Return CStr(I2TradeAccounts(strUserId, Nothing, Nothing, Nothing).Count)
     End Function
 
     Public Function GetNickNameAndFullName_i2Trade_Forlaunch(ByVal strUserId As String) As String
@@ -686,7 +686,7 @@ Public Class BizDAL
 
     ' Company names, then best bids and offers by level: bid volume, bid, offer, offer volume; ten levels when asked, else three.
     Public Function GetBidOfferSETNew(ByVal strSymbol As String, ByVal clsPrs As TorneRel.Libraries.Database.MySQL, ByVal clsPsims As TorneRel.Libraries.Database.MySQL, ByVal blnIsTenLevel As Boolean) As String
-        Dim lst = GetList(clsPsims, "PSIMS", "select symbol, name_en, name_th from tbl_company where symbol=@p0", strSymbol)
+        Dim lst = GetList(clsPsims, "PSIMS", "select @p0, max(name_en), max(name_th) from tbl_company where symbol=@p0", strSymbol)
         lst.AddRange(GetList(clsPrs, "PRS", "select level, max(if(side='B',volume,null)), max(if(side='B',price,null)), max(if(side='S',price,null)), max(if(side='S',volume,null)) from tbl_bid_offer where symbol=@p0 and level<=@p1 group by level order by level", strSymbol, If(blnIsTenLevel AndAlso bSupportBidOfferSet10Spread, 10, 3)))
         Return JoinRows(lst)
     End Function
@@ -767,12 +767,13 @@ Public Class BizDAL
         Return GetRows("PRS", strSql & " where i.symbol in (" & strMainIndex & ") order by field(i.symbol," & strMainIndex & ")", args)
     End Function
 
-    ' Impact of each member of index @p0 (stocks whose market, sector or industry it is), in index points:
+    ' Impact of each member of index @p0 (stocks whose market, sector or industry it is, or listed in tbl_index_member), in index points:
     ' (last - prior) * listed_share * index prior / the members' prior market value.
     Private Function ImpactSql(ByVal strSelect As String, ByVal strTail As String) As String
+        Const MEMBER As String = "(@p0 in (s.market,s.sector,s.industry) or s.symbol in (select symbol from tbl_index_member where index_symbol=@p0))"
         Return "select " & strSelect & " from (select s.symbol,s.sector,(s.last-s.prior)*s.listed_share*i.prior/t.mv impact from tbl_stock s " &
-            "join tbl_index i on i.symbol=@p0 join (select sum(prior*listed_share) mv from tbl_stock where @p0 in (market,sector,industry)) t " &
-            "where @p0 in (s.market,s.sector,s.industry)) x " & strTail
+            "join tbl_index i on i.symbol=@p0 join (select sum(s.prior*s.listed_share) mv from tbl_stock s where " & MEMBER & ") t " &
+            "where " & MEMBER & ") x " & strTail
     End Function
 
     ' Index rows of the sectors or industries (strCol) of the stocks whose strFilterCol is strValue ("" for all).
@@ -1004,7 +1005,7 @@ Public Class BizDAL
         Select Case strMeasure.ToLower
             Case "volume" : strOrder = "11 desc"
             Case "gainer" : strOrder = "10 desc"
-            Case "loser" : strOrder = "10"
+            Case "loser" : strOrder = "(s.last-s.prior)/s.prior is null, 10"
             Case Else : strOrder = "12 desc"
         End Select
         Return JoinRows(QuoteList("(s.market=@p0 or @p0='') and (s.sec_type=@p1 or @p1='') order by " & strOrder & ", 1 limit @p2", False, strMarket, strSecType, intTop))
@@ -1109,9 +1110,9 @@ Public Class BizDAL
         Return GetList(db, "PRS", "select symbol, last, last - prior from tbl_index where symbol = @p0 union all select symbol, last, last - prior from tbl_stock where symbol = @p0", strSymbol)
     End Function
 
-    ' The 20 most active series by volume, or as asked by OI, GAIN or LOSS.
+    ' The 20 most active series (of TFEX, live ones) by volume, or as asked by OI, GAIN or LOSS.
     Private Function MostActive(ByVal strDB As String, ByVal strSort As String) As String
-        Return GetRows(strDB, "select symbol, last, last - prior, round((last - prior) * 100 / prior, 2), volume, oi from tbl_series order by case @p0 when 'OI' then oi when 'GAIN' then (last - prior) / prior when 'LOSS' then (prior - last) / prior else volume end desc, symbol limit 20", UCase(strSort))
+        Return GetRows(strDB, "select symbol, last, last - prior, round((last - prior) * 100 / prior, 2), volume, oi from tbl_series" & If(strDB = "TFEX", " where expire_date >= curdate()", "") & " order by case @p0 when 'OI' then oi when 'GAIN' then (last - prior) / prior when 'LOSS' then (prior - last) / prior else volume end desc, symbol limit 20", UCase(strSort))
     End Function
 
     ' Live series of the listed instruments ("" all) and of one underlying ("" all).
@@ -1165,19 +1166,19 @@ Public Class BizDAL
 
     ' Calls and puts of an underlying side by side, by expiry and strike.
     Public Function GetTFEXPriceOption(ByVal strUnderlying As String) As String
-        Return GetRows("TFEX", "select c.expire_date, c.strike, c.symbol, c.last, c.volume, c.oi, p.symbol, p.last, p.volume, p.oi from tbl_series c join tbl_series p on p.underlying = c.underlying and p.expire_date = c.expire_date and p.strike = c.strike and p.series_type = 'P' where c.series_type = 'C' and c.underlying = @p0 order by c.expire_date, c.strike", strUnderlying)
+        Return GetRows("TFEX", "select c.expire_date, c.strike, c.symbol, c.last, c.volume, c.oi, p.symbol, p.last, p.volume, p.oi from tbl_series c join tbl_series p on p.underlying = c.underlying and p.expire_date = c.expire_date and p.strike = c.strike and p.series_type = 'P' where c.series_type = 'C' and c.underlying = @p0 and c.expire_date >= curdate() order by c.expire_date, c.strike", strUnderlying)
     End Function
 
     ' Each pair of an underlying's futures, near and far, with the spread between their last prices.
     Public Function GetCombinationSeries(ByVal strUnderlying As String) As String
-        Return GetRows("TFEX", "select a.symbol, b.symbol, a.last, b.last, b.last - a.last from tbl_series a join tbl_series b on b.underlying = a.underlying and b.series_type = 'F' and b.expire_date > a.expire_date where a.series_type = 'F' and a.underlying = @p0 order by a.expire_date, b.expire_date", strUnderlying)
+        Return GetRows("TFEX", "select a.symbol, b.symbol, a.last, b.last, b.last - a.last from tbl_series a join tbl_series b on b.underlying = a.underlying and b.series_type = 'F' and b.expire_date > a.expire_date where a.series_type = 'F' and a.underlying = @p0 and a.expire_date >= curdate() order by a.expire_date, b.expire_date", strUnderlying)
     End Function
 
     ' An underlying's futures against its last price: days to expiry, basis and basis in percent.
     Public Function GetFuturesAnalysis(ByVal strUnderlying As String) As String
         Dim lst = UnderlyingQuote(Nothing, strUnderlying)
         If lst.Count = 0 Then Return ""
-        Return GetRows("TFEX", "select symbol, expire_date, datediff(expire_date, curdate()), last, @p1, last - @p1, round((last - @p1) * 100 / @p1, 2) from tbl_series where underlying = @p0 and series_type = 'F' order by expire_date", strUnderlying, CDec(lst(0)(1)))
+        Return GetRows("TFEX", "select symbol, expire_date, datediff(expire_date, curdate()), last, @p1, last - @p1, round((last - @p1) * 100 / @p1, 2) from tbl_series where underlying = @p0 and series_type = 'F' and expire_date >= curdate() order by expire_date", strUnderlying, CDec(lst(0)(1)))
     End Function
 
     Public Function GetListIndexBroadTFEX() As String
@@ -1211,7 +1212,7 @@ Public Class BizDAL
     End Function
 
     Public Function GetNewMarketInfoTfexStatus() As String
-        Return GetRows("TFEX", "select market, status, last_update from tbl_market_status order by market")
+        Return GetIndexBoardMarketStatus()
     End Function
 
     Public Function GetMostActiveTFEX(ByVal strSort As String) As String
@@ -1233,12 +1234,13 @@ Public Class BizDAL
 
     ' Volume traded at each price on a day, of one side (B, S; "0" both), between two times ("" open-ended).
     Public Function GetVolumeAtPriceTFEX(ByVal Key As String, ByVal strSymbol As String, ByVal strDate As String, ByVal strSide As String, ByVal strFrom As String, ByVal strTo As String, ByVal intParam6 As Integer) As String
-        Return GetRows("TFEX", "select price, sum(volume) from tbl_trade_log where symbol = @p0 and date(trade_time) = @p1 and (@p2 = '0' or side = @p2) and (@p3 = '' or time(trade_time) >= @p3) and (@p4 = '' or time(trade_time) <= @p4) group by price order by price desc", strSymbol, strDate, strSide, strFrom, strTo)
+        Return GetRows("TFEX", "select price, sum(volume)" & TradeWhere & SideTimeWhere & " group by price order by price desc", strSymbol, strDate, strDate, strSide, strFrom, strTo)
     End Function
 
     ' ==== K. Graphs, trade log and price analysis ====
 
     Private Const TradeWhere As String = " from tbl_trade_log where symbol=@p0 and date(trade_time) between @p1 and @p2"
+    Private Const SideTimeWhere As String = " and (@p3 = '0' or side = @p3) and (@p4 = '' or time(trade_time) >= @p4) and (@p5 = '' or time(trade_time) <= @p5)"
 
     ' A comparison the caller names, one of a fixed few.
     Private Function SqlOp(ByVal s As String) As String
@@ -1299,19 +1301,19 @@ Public Class BizDAL
         Return GetRows("PRS", "select count(*),sum(volume)" & TradeWhere & " and @p3 in ('',side)", strSymbol, strFrom, strTo, strSide)
     End Function
 
-    ' Volume, buy volume and sell volume of the trades by strKey, highest first.
-    Private Function SideSum(ByVal strKey As String, ByVal strSymbol As String, ByVal strFrom As String, ByVal strTo As String) As String
-        Return GetRows("PRS", "select " & strKey & " k,sum(volume),sum(if(side='B',volume,0)),sum(if(side='S',volume,0))" & TradeWhere & " group by k order by k desc", strSymbol, strFrom, strTo)
+    ' Volume, buy volume and sell volume of the trades by strKey, highest first; strWhere narrows them further.
+    Private Function SideSum(ByVal strKey As String, ByVal strWhere As String, ByVal ParamArray args() As Object) As String
+        Return GetRows("PRS", "select " & strKey & " k,sum(volume),sum(if(side='B',volume,0)),sum(if(side='S',volume,0))" & TradeWhere & strWhere & " group by k order by k desc", args)
     End Function
 
-    ' At each price, over the date asked and the days back asked.
-    Public Function GetVolumeAtPrice(ByVal Key As String, ByVal strSymbol As String, ByVal strDate As String, ByVal strDaysBack As String, ByVal ParamArray rest() As Object) As String
-        Return SideSum("price", strSymbol, CDate(strDate).AddDays(-Val(strDaysBack)).ToString("yyyy-MM-dd"), strDate)
+    ' At each price on a day, of one side (B, S; "0" both), between two times ("" open-ended), as GetVolumeAtPriceTFEX reads them.
+    Public Function GetVolumeAtPrice(ByVal Key As String, ByVal strSymbol As String, ByVal strDate As String, ByVal strSide As String, ByVal strFrom As String, ByVal strTo As String, ByVal intParam6 As Integer) As String
+        Return SideSum("price", SideTimeWhere, strSymbol, strDate, strDate, strSide, strFrom, strTo)
     End Function
 
     ' By day between the dates asked.
     Public Function GetBuySellTrend(ByVal strSymbol As String, ByVal strFrom As String, ByVal strTo As String, ByVal ParamArray rest() As Object) As String
-        Return SideSum("date(trade_time)", strSymbol, strFrom, strTo)
+        Return SideSum("date(trade_time)", "", strSymbol, strFrom, strTo)
     End Function
 
     ' Percent change of the last close from the last close n months before it.
@@ -1507,7 +1509,7 @@ Public Class BizDAL
         Return GetRows("PSIMS", "select year, quarter, f_score, g_score from tbl_fg_score where symbol = @p0 and year >= @p1 and (quarter > 0) = @p2 order by year, quarter", strSymbol, strFromYear, blnQuarter)
     End Function
 
-    ' {year, year-end close, P/E, P/BV} of each whole year in the range with a statement and a price.
+    ' {year, year-end close, P/E, P/BV} of each whole year in the range with a statement and a price; NaN where EPS or book value is missing or 0.
     Private Function PePbvYears(ByVal strSymbol As String, ByVal strFromYear As String, ByVal strToYear As String) As List(Of Double())
         Dim dicClose As New Dictionary(Of String, Double)
         For Each r In GetList("PRS", "select year(trade_date), close from tbl_daily_price where symbol = @p0 and trade_date in (select max(trade_date) from tbl_daily_price where symbol = @p0 group by year(trade_date))", strSymbol)
@@ -1516,21 +1518,23 @@ Public Class BizDAL
         Dim lst As New List(Of Double())
         For Each r In GetList("PSIMS", "select year, eps, book_value from tbl_financial where symbol = @p0 and quarter = 0 and " & YEARS, strSymbol, strFromYear, strToYear)
             Dim c As Double
-            If dicClose.TryGetValue(r(0), c) Then lst.Add({r(0), c, c / r(1), c / r(2)})
+            If dicClose.TryGetValue(r(0), c) Then lst.Add({r(0), c, If(Val(r(1)) = 0, Double.NaN, c / Val(r(1))), If(Val(r(2)) = 0, Double.NaN, c / Val(r(2)))})
         Next
         Return lst
     End Function
 
-    ' Column i's min, average - SD, average, average + SD, max, and last value * dblRate.
+    ' Column i's min, average - SD, average, average + SD, max (over the years that have it), and last value * dblRate.
     Private Function Zone(ByVal lst As List(Of Double()), ByVal i As Integer, ByVal dblRate As Double) As Double()
-        Dim v = lst.ConvertAll(Function(r) r(i))
+        Dim v = lst.ConvertAll(Function(r) r(i)).FindAll(Function(x) Not Double.IsNaN(x))
+        If v.Count = 0 Then v.Add(Double.NaN)
         Dim dblAvg = System.Linq.Enumerable.Average(v)
         Dim dblSd = Math.Sqrt(System.Linq.Enumerable.Average(v.ConvertAll(Function(x) (x - dblAvg) ^ 2)))
-        Return {System.Linq.Enumerable.Min(v), dblAvg - dblSd, dblAvg, dblAvg + dblSd, System.Linq.Enumerable.Max(v), v(v.Count - 1) * dblRate}
+        Return {System.Linq.Enumerable.Min(v), dblAvg - dblSd, dblAvg, dblAvg + dblSd, System.Linq.Enumerable.Max(v), lst(lst.Count - 1)(i) * dblRate}
     End Function
 
+    ' NaN is left empty.
     Private Function JoinD(ByVal d() As Double) As String
-        Return String.Join("|", Array.ConvertAll(d, Function(x) Math.Round(x, 2)))
+        Return String.Join("|", Array.ConvertAll(d, Function(x) If(Double.IsNaN(x), "", CStr(Math.Round(x, 2)))))
     End Function
 
     ' year|close|P/E|P/BV of each year, then AVG|average P/E|average P/BV.
@@ -1569,12 +1573,12 @@ Public Class BizDAL
         Return GetPriceFundAdvance(strFund, "", blnUpdate)
     End Function
 
-    ' Funds of a category by their return in percent from the first NAV on or after strFromDate to the last on or before
-    ' strToDate, highest first. The fourth field is taken and not used: nothing in Service.vb says what it means.
+    ' Funds of a category by their return in percent from the first to the last NAV from strFromDate to strToDate,
+    ' highest first. The fourth field is taken and not used: nothing in Service.vb says what it means.
     Public Function GetFundRanking(ByVal strCategory As String, ByVal strFromDate As String, ByVal strToDate As String, ByVal strParam3 As String) As String
         Return GetRows("PSIMS", "select f.fund_code, f.name, round((e.nav / s.nav - 1) * 100, 2) r from tbl_fund f " &
-            "join tbl_fund_nav s on s.fund_code = f.fund_code and s.nav_date = (select min(nav_date) from tbl_fund_nav where fund_code = f.fund_code and nav_date >= @p1) " &
-            "join tbl_fund_nav e on e.fund_code = f.fund_code and e.nav_date = (select max(nav_date) from tbl_fund_nav where fund_code = f.fund_code and nav_date <= @p2) " &
+            "join tbl_fund_nav s on s.fund_code = f.fund_code and s.nav_date = (select min(nav_date) from tbl_fund_nav where fund_code = f.fund_code and nav_date between @p1 and @p2) " &
+            "join tbl_fund_nav e on e.fund_code = f.fund_code and e.nav_date = (select max(nav_date) from tbl_fund_nav where fund_code = f.fund_code and nav_date between @p1 and @p2) " &
             "where f.category = @p0 order by r desc", strCategory, strFromDate, strToDate)
     End Function
 

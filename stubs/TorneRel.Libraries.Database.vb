@@ -8,7 +8,7 @@ Namespace TorneRel.Libraries.Database
         Private ReadOnly strConnection As String
 
         Public Sub New(ByVal strUser As String, ByVal strPassword As String, ByVal strHost As String)
-            strConnection = "server=" & strHost & ";user id=" & strUser & ";password=" & strPassword & ";charset=utf8mb4;Allow User Variables=true"
+            strConnection = "server=" & strHost & ";user id=" & strUser & ";password=" & strPassword & ";charset=utf8mb4"
         End Sub
 
         ' Values in args are bound to @p0, @p1, … in the SQL.

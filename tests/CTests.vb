@@ -34,7 +34,7 @@ Public Class CTests
         User("cu4", 5)
         User("cu5", 400)
         User("cu6", -1)
-        Assert.Equal("", Run("0064", "cu4|bad|dev4|1|ios"))
+        Assert.Equal("", Run("0064", "cu4|bad|dev4|1|ios") & Run("0064", "cu4|PW|dev4|1") & Run("0064", "cu4|pw  |dev4|1"))
         Assert.Equal("", Run("0064", "cu6|pw|dev6|1"))
         Assert.StartsWith("cu4|F|", Run("0064", "cu4|pw|dev4|1"))
         Assert.StartsWith("dev4|Login|", Run("0036", "cu4"))
@@ -64,10 +64,11 @@ Public Class CTests
         Sql("newcustomer", "replace into tbl_i2trade_account values ('cu8', 'B1', 'A1', 'REAL'), ('cu8', 'B1', 'A2', 'DEMO'), ('cu8', 'B2', 'A3', 'REAL')")
         Assert.Equal("B1|A1|REAL^B1|A2|DEMO^B2|A3|REAL", Run("0079", "cu8"))
         Assert.Equal("1", Run("0080", "cu8|A2"))
-        Assert.Equal("0", Run("0080", "cu8|A9"))
+        Assert.Equal("0", Run("0080", "cu8|%"))
         Assert.Equal("nick|F", Run("0081", "cu8"))
         Assert.Equal("3", Run("0090", "cu8"))
         Assert.Equal("B1|A1|REAL", Run("0093", "cu8|B1"))
+        Assert.Equal("", Run("0093", "cu8|%"))
         Assert.Equal("B1|A1|REAL^B1|A2|DEMO", Run("0093N", "cu8|B1"))
     End Sub
 End Class

@@ -11,10 +11,11 @@ Public Class FTests
 
     <Fact>
     Public Sub BestBidsOffersAndTheirVolumes()
-        Sql("prs", "delete from tbl_bid_offer where symbol='FSYM3'; insert into tbl_bid_offer (symbol, side, level, price, volume) values ('FSYM3','B',1,10.3,100),('FSYM3','B',2,10.2,200),('FSYM3','S',1,10.4,300),('FSYM3','B',4,10,5)")
+        Sql("prs", "delete from tbl_bid_offer where symbol in ('FSYM3','FSYM7'); insert into tbl_bid_offer (symbol, side, level, price, volume) values ('FSYM7','B',1,1.19,1000),('FSYM3','B',1,10.3,100),('FSYM3','B',2,10.2,200),('FSYM3','S',1,10.4,300),('FSYM3','B',4,10,5)")
         Sql("psims", "replace into tbl_company (comid, symbol, name_th, name_en) values (60003,'FSYM3','เอฟสาม','F Three')")
         Assert.Equal("FSYM3|F Three|เอฟสาม^1|100|10.30|10.40|300^2|200|10.20||", Run("005", "FSYM3"))
         Assert.EndsWith("|10.20||^4|5|10.00||", Run("005", "FSYM3|True"))
+        Assert.Equal("FSYM7||^1|1000|1.19||", Run("005", "FSYM7"))
         Assert.Equal("FSYM3|305|300", Run("030", "FSYM3"))
     End Sub
 

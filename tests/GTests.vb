@@ -1,9 +1,9 @@
 Public Class GTests
 
     Private Sub Seed()
-        Sql("prs", "replace into tbl_index (symbol,prior,last) values ('GSEC',100,102.5),('GSEC2',50,50),('GIND',200,205);" &
+        Sql("prs", "replace into tbl_index (symbol,prior,last) values ('GSEC',100,102.5),('GX50',100,102.5),('GSEC2',50,50),('GIND',200,205);" &
             "replace into tbl_stock (symbol,market,sector,industry,prior,last,listed_share) values " &
-            "('GSYM1','SET','GSEC','GIND',10,11,1000),('GSYM2','SET','GSEC','GIND',20,19,500),('GSYM3','SET','GSEC2','GIND',5,5,100)")
+            "('GSYM1','SET','GSEC','GIND',10,11,1000),('GSYM2','SET','GSEC','GIND',20,19,500),('GSYM3','SET','GSEC2','GIND',5,5,100);replace into tbl_index_member values ('GX50','GSYM1'),('GX50','GSYM2')")
     End Sub
 
     <Fact>
@@ -29,6 +29,8 @@ Public Class GTests
         ' Members' prior market value 20000: (11-10)*1000*100/20000 and (19-20)*500*100/20000.
         Assert.Equal("GSYM1|5.00^GSYM2|-2.50", Run("015", "GSEC"))
         Assert.Equal("GSEC|2.50|2.50", Run("027", "GSEC"))
+        Assert.Equal("GSYM1|5.00^GSYM2|-2.50", Run("015", "GX50"))
+        Assert.Equal("GX50|2.50|2.50", Run("027", "GX50"))
     End Sub
 
     <Fact>

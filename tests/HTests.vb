@@ -5,6 +5,7 @@ Public Class HTests
         Sql("prs", "replace into tbl_market_status values ('HMK1','O','2024-05-01 09:55:00'),('HMK2','C','2024-05-01 16:30:00')")
         Assert.Contains("HMK1|O|2024-05-01 09:55:00^HMK2|C|2024-05-01 16:30:00", Run("072"))
         Assert.Equal("HMK2|C|2024-05-01 16:30:00", Run("0046", "HMK2"))
+        Assert.Contains("HMK2|C|2024-05-01 16:30:00", Run("0105"))
     End Sub
 
     <Fact>

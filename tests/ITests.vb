@@ -24,9 +24,10 @@ Public Class ITests
         Assert.Equal("ISYM1 ISYM2", Symbols(Run("080", "IMKT||False|5")))
         Assert.Equal("ISYM2", Symbols(Run("080", "IMKT||True|1")))
         Assert.EndsWith("|1.0000|11.00||", Run("080", "IMKT||False|1"))
-        Sql("prs", "replace into tbl_stock (symbol, market, prior, last) values ('ISYM4','IMK2',1,10),('ISYM5','IMK2',1,9)")
+        Sql("prs", "replace into tbl_stock (symbol, market, prior, last) values ('ISYM4','IMK2',1,10),('ISYM5','IMK2',1,9),('ISYM6','IMK2',null,null)")
         Dim s = Run("058", "gainer|1000")
         Assert.InRange(s.IndexOf("ISYM4|"), 0, s.IndexOf("ISYM5|"))
+        Assert.Equal("ISYM5", Symbols(Run("012", "IMK2|loser|1")))
     End Sub
 
     <Fact>

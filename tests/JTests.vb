@@ -2,7 +2,7 @@ Public Class JTests
 
     Private Sub Series()
         Sql("prs", "replace into tbl_index (symbol, prior, last) values ('JSET50', 895, 900)")
-        Sql("tfex", "delete from tbl_series where underlying in ('JSET50', 'JUSD'); insert into tbl_series (symbol, underlying, series_type, expire_date, prior, last, settle, volume, oi, instrument) values " &
+        Sql("tfex", "delete from tbl_series where underlying in ('JSET50', 'JUSD') or symbol like 'JOLD%'; insert into tbl_series (symbol, underlying, series_type, expire_date, prior, last, settle, volume, oi, instrument) values " &
             "('JS50H30','JSET50','F','2030-03-28',900,905,904,1000,5000,'INDEX'),('JS50M30','JSET50','F','2030-06-27',902,910,909,300,2000,'INDEX'),('JUSDH30','JUSD','F','2030-03-28',35,35.5,35.4,20,30,'CURRENCY')")
     End Sub
 
@@ -46,6 +46,13 @@ Public Class JTests
         Assert.Equal(rows(0), Run("068", "JS50H30|" & rows(1).Split("|"c)(0) & "|9"))
         Assert.Equal("906.00|4^905.00|5", Run("069", "JS50H30|2024-01-02"))
         Assert.Equal("905.00|3", Run("082", "JS50H30|2024-01-02|B|09:00|12:00|0"))
+    End Sub
+
+    <Fact>
+    Public Sub ExpiredSeriesAreLeftOut()
+        Series()
+        Sql("tfex", "insert into tbl_series (symbol, underlying, series_type, strike, expire_date, volume) values ('JOLD1','JSET50','F',null,'2020-03-27',99999),('JOLD2','JSET50','C',900,'2020-03-27',1),('JOLD3','JSET50','P',900,'2020-03-27',1)")
+        Assert.DoesNotContain("JOLD", Run("036") & Run("087", "JSET50") & Run("089", "JSET50") & Run("097", "JSET50"))
     End Sub
 
     <Fact>

@@ -25,7 +25,8 @@ Public Class KTests
         Dim lst = Run("056", "KSYM1|2024-01-09|2024-01-09").Split("^"c)
         Assert.Equal(2, lst.Length)
         Assert.EndsWith("|2024-01-09 10:01:00|12.00|50|S", lst(0))
-        Assert.Equal("12.50|7|0|7^12.00|150|100|50", Run("081", "KSYM1|2024-01-09|1|||"))
+        Assert.Equal("12.00|150|100|50", Run("033", "KSYM1|2024-01-09"))
+        Assert.Equal("12.00|100|100|0", Run("081", "KSYM1|2024-01-09|0|10:00:00|10:00:30|0"))
     End Sub
 
     <Fact>

@@ -36,6 +36,8 @@ Public Class MTests
         ' P/E: 20 / 1, 30 / 1.5, 45 / 3; P/BV: 2, 2.73, 3.75
         Assert.Equal("2021|20|20|2^2022|30|20|2.73^2023|45|15|3.75^AVG|18.33|2.83", Run("0082", "MSYM1|2021|2023"))
         Assert.Equal("2022|30|20|2.73^AVG|20|2.73", Run("0082", "MSYM1|2022|2022|"))
+        Sql("psims", "update tbl_financial set eps = 0, book_value = null where symbol = 'MSYM1' and year = 2022")
+        Assert.Equal("2021|20|20|2^2022|30||^2023|45|15|3.75^AVG|17.5|2.88", Run("0082", "MSYM1|2021|2023"))
     End Sub
 
 End Class

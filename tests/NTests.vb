@@ -18,6 +18,7 @@ Public Class NTests
         PutFunds()
         Assert.Equal("NF2|Fund two|50.00^NF1|Fund one|20.00", Run("0145", "NEQ|2024-01-01|2024-12-31"))
         Assert.Equal("NF1|Fund one|10.00^NF2|Fund two|0.00", Run("0145", "NEQ|2024-01-01|2024-07-01"))
+        Assert.Equal("", Run("0145", "NEQ|2024-07-01|2024-12-01"))
     End Sub
 
     <Fact>

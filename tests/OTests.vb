@@ -7,6 +7,7 @@ Public Class OTests
         Assert.Equal("0", Run("0033", "ouser1,LAYOUT,main,other"))
         Assert.Equal("1", Run("0033", "ouser1,WATCH,w1,PTT AOT"))
         Assert.Equal("1", Run("0034", "ouser1,LAYOUT,main,a=3"))
+        Assert.Equal("00", Run("0034", "ouser1,LAYOUT,main") & Run("0033", "ouser1,LAYOUT"))
         Assert.StartsWith("LAYOUT|main|a=3|", Run("0032", "ouser1|LAYOUT|main"))
         Assert.Equal("1", Run("0035", "ouser1,LAYOUT,main"))
         Assert.StartsWith("WATCH|w1|PTT AOT|", Run("0032", "ouser1||"))
