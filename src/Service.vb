@@ -15,6 +15,8 @@ Public Class Service
     'Class construction
     Dim _biz As BizDAL = Nothing
     Public strTempRequestKey As String = ""
+    ' Set once Html5ReturnValue has found the web session: ReturnValue then takes the caller's own key.
+    Dim bIsSessionChecked As Boolean = False
     Sub New()
         If Not Application("BizDAL") Is Nothing Then
             _biz = CType(Application("BizDAL"), BizDAL)
@@ -65,6 +67,7 @@ Public Class Service
             End If
 
             If boolCheckCommandNoAuthen = False AndAlso boolCheckSessionWebId <> False Then
+                bIsSessionChecked = True
                 strreturn = ReturnValue(strKeyAuth, strCmd, strParam)
             ElseIf boolCheckCommandNoAuthen = False Then
                 strreturn = "ERROR_AUTHENTICATION_EXPIRED"
@@ -159,7 +162,7 @@ Public Class Service
 
             If strReturnValueDisconnectionRequest Is Nothing Then strReturnValueDisconnectionRequest = ""
             strReturnValueDisconnectionRequest = strReturnValueDisconnectionRequest.Trim.ToUpper
-            If (Key = _biz.KeyAuth) OrElse (Key <> "") Then
+            If (Key = _biz.KeyAuth) OrElse (bIsSessionChecked AndAlso Key <> "") Then
                 If Param <> "" Then
                     vValue = Split(Param, "|")
                 Else
@@ -189,6 +192,7 @@ Public Class Service
                 If bIsLogRequstSmartData = True Then
                     If strReturnValueDisconnectionRequest = "Y" Then
                         Context.Response.Close()
+                        Return ""
                     Else
                         Return ""
                     End If
@@ -447,7 +451,7 @@ Public Class Service
                                     If vValue.Length >= 16 Then blnIsDisplaySymbol = True
                                 End If
                             End If
-                            If CDbl(strnumrecord) >= 2 Then
+                            If strnumrecord <> "" AndAlso CDbl(strnumrecord) >= 2 Then
                                 If vValue.Length >= 17 Then
                                     If vValue(16) <> "" Then
                                         IsGraphLog = True
@@ -629,7 +633,7 @@ Public Class Service
                                     If vValue.Length >= 16 Then blnIsDisplaySymbol = True
                                 End If
                             End If
-                            If CDbl(strnumrecord) >= 2 Then
+                            If strnumrecord <> "" AndAlso CDbl(strnumrecord) >= 2 Then
                                 If vValue.Length >= 17 Then
                                     If vValue(16) <> "" Then
                                         IsGraphLog = True
@@ -801,7 +805,7 @@ Public Class Service
                                     If vValue.Length >= 16 Then blnIsDisplaySymbol = True
                                 End If
                             End If
-                            If CDbl(strnumrecord) >= 2 Then
+                            If strnumrecord <> "" AndAlso CDbl(strnumrecord) >= 2 Then
                                 If vValue.Length >= 17 Then
                                     If vValue(16) <> "" Then
                                         IsGraphLog = True
@@ -2169,6 +2173,7 @@ Public Class Service
 
         Catch ex As Exception
             _biz.DetectErrorMsg(ex, System.Reflection.MethodBase.GetCurrentMethod.ToString() & " : " & ex.Message)
+            sReturn = Nothing
         End Try
         Return (sReturn)
     End Function
@@ -2192,6 +2197,7 @@ Public Class Service
 
         Catch ex As Exception
             _biz.DetectErrorMsg(ex, System.Reflection.MethodBase.GetCurrentMethod.ToString() & " : " & ex.Message)
+            sReturn = Nothing
         End Try
         Return (sReturn)
     End Function
@@ -2216,6 +2222,7 @@ Public Class Service
 
         Catch ex As Exception
             _biz.DetectErrorMsg(ex, System.Reflection.MethodBase.GetCurrentMethod.ToString() & " : " & ex.Message)
+            sReturn = Nothing
         End Try
         Return (sReturn)
     End Function
@@ -2267,6 +2274,7 @@ Public Class Service
 
         Catch ex As Exception
             _biz.DetectErrorMsg(ex, System.Reflection.MethodBase.GetCurrentMethod.ToString() & " : " & ex.Message)
+            sReturn = Nothing
         End Try
         Return (sReturn)
     End Function

@@ -5,7 +5,7 @@ Public Class CTests
     End Sub
 
     Private Function H5(ByVal strUser As String, ByVal strSess As String, ByVal strCmd As String, ByVal strParam As String) As String
-        Return Post("Html5ReturnValue", "strUserId", strUser, "strSessionWebId", strSess, "strKeyAuth", "test", "strCmd", strCmd, "strParam", strParam)
+        Return Post("Html5ReturnValue", "strUserId", strUser, "strSessionWebId", strSess, "strKeyAuth", "backend", "strCmd", strCmd, "strParam", strParam)
     End Function
 
     <Fact>

@@ -16,7 +16,7 @@ Public Module Helpers
         End Using
     End Function
 
-    Public Function Run(ByVal strCmd As String, Optional ByVal strParam As String = "", Optional ByVal strKey As String = "test") As String
+    Public Function Run(ByVal strCmd As String, Optional ByVal strParam As String = "", Optional ByVal strKey As String = "backend") As String
         Return Post("ReturnValue", "Key", strKey, "Cmd", strCmd, "Param", strParam)
     End Function
 

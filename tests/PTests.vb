@@ -1,6 +1,12 @@
 Public Class PTests
     Private ReadOnly k As String = "PK" & Guid.NewGuid().ToString("N")
 
+    ' A command sent with the key k by the open web session of puser1.
+    Private Function H5(ByVal strCmd As String, ByVal strParam As String) As String
+        Sql("html5", "replace into tbl_trans_authentication values ('puser1', 'pweb1')")
+        Return Post("Html5ReturnValue", "strUserId", "PUser1", "strSessionWebId", "pweb1", "strKeyAuth", k, "strCmd", strCmd, "strParam", strParam)
+    End Function
+
     ' The first field of a query's first row (Helpers has no reading call).
     <Fact>
     Public Sub SmartAlertsAndTheirEmail()
@@ -21,18 +27,17 @@ Public Class PTests
     <Fact>
     Public Sub UsageLogsAreReadBackAndRequestsWritten()
         Dim strToday = Now.ToString("yyyy-MM-dd")
-        Run("078", "PSYM1|2020|2020", k)
-        Assert.Contains(k & "|DividendAnalysis|PSYM1|" & strToday, Run("0146", strToday, k))
-        Run("0136", "MACD", k)
-        Assert.Contains(k & "|MACD|" & strToday, Run("0147", strToday, k))
-        Assert.True(CInt(Run("0048", "", k)) >= 5)
+        H5("078", "PSYM1|2020|2020")
+        Assert.Contains(k & "|DividendAnalysis|PSYM1|" & strToday, H5("0146", strToday))
+        H5("0136", "MACD")
+        Assert.Contains(k & "|MACD|" & strToday, H5("0147", strToday))
+        Assert.True(CInt(H5("0048", "")) >= 5)
         Assert.Equal("5", Sql("newcustomer", "select count(*) from tbl_log_request where key_auth = '" & k & "'"))
     End Sub
 
     <Fact>
     Public Sub CassandraLogKeepsTheRequest()
-        Sql("html5", "replace into tbl_trans_authentication values ('puser1', 'pweb1')")
-        Assert.Equal("1", Post("Html5ReturnValue", "strUserId", "PUser1", "strSessionWebId", "pweb1", "strKeyAuth", k, "strCmd", "HTML097", "strParam", "x|y"))
+        Assert.Equal("1", H5("HTML097", "x|y"))
         Dim strFile = IO.Path.Combine(IO.Path.GetTempPath(), "cassandra-127.0.0.1", "log_request")
         Assert.Contains(String.Join(vbTab, k, "puser1", "HTML097", "x|y"), IO.File.ReadAllText(strFile))
     End Sub

@@ -1,13 +1,14 @@
 Public Class PipelineTests
 
     <Fact>
-    Public Sub ReturnValueRefusesEmptyKeyBlockedCommandAndLongRequest()
+    Public Sub ReturnValueRefusesOtherKeyBlockedCommandAndLongRequest()
         Assert.Equal("Key Error", Run("200", "", ""))
+        Assert.Equal("Key Error", Run("200", "", "test"))
         Assert.Equal("", Run("301", "", ""))
         Assert.Equal("", Run("200", New String("x"c, 5000)))
-        Sql("newcustomer", "delete from tbl_log_request_length where key_auth = 'blk'")
-        Run("#301", New String("x"c, 5000), "blk")
-        Assert.Equal("0", Sql("newcustomer", "select count(*) from tbl_log_request_length where key_auth = 'blk'"))
+        Sql("newcustomer", "delete from tbl_log_request_length where cmd = '#301'")
+        Run("#301", New String("x"c, 5000))
+        Assert.Equal("0", Sql("newcustomer", "select count(*) from tbl_log_request_length where cmd = '#301'"))
     End Sub
 
     <Fact>
