@@ -4,20 +4,16 @@ Public Class CTests
         Sql("newcustomer", "replace into tbl_user (user_id, password, full_name, expire_date, nick_name) values ('" & strId & "', 'pw', 'F', curdate() + interval " & intDays & " day, 'nick')")
     End Sub
 
-    Private Function H5(ByVal strUser As String, ByVal strSess As String, ByVal strCmd As String, ByVal strParam As String) As String
-        Return Post("Html5ReturnValue", "strUserId", strUser, "strSessionWebId", strSess, "strKeyAuth", "backend", "strCmd", strCmd, "strParam", strParam)
-    End Function
-
     <Fact>
     Public Sub WebSessionOpensChecksAndEnds()
         User("cu1", 100)
         User("cu2", -1)
-        H5("cu1", "", "HTML014", "cu1|cs1")
-        H5("cu2", "", "HTML014", "cu2|cs2")
-        Assert.Equal("1", H5("cu1", "cs1", "0043", "cu1|cs1|"))
-        Assert.Equal("ERROR_AUTHENTICATION_EXPIRED", H5("cu2", "cs2", "0043", "cu2|cs2|"))
+        Html5("cu1", "", "HTML014", "cu1|cs1")
+        Html5("cu2", "", "HTML014", "cu2|cs2")
+        Assert.Equal("1", Html5("cu1", "cs1", "0043", "cu1|cs1|"))
+        Assert.Equal("ERROR_AUTHENTICATION_EXPIRED", Html5("cu2", "cs2", "0043", "cu2|cs2|"))
         Assert.Equal("1", Run("0044", "cu1"))
-        Assert.Equal("ERROR_AUTHENTICATION_EXPIRED", H5("cu1", "cs1", "0043", "cu1|cs1|"))
+        Assert.Equal("ERROR_AUTHENTICATION_EXPIRED", Html5("cu1", "cs1", "0043", "cu1|cs1|"))
     End Sub
 
     <Fact>
@@ -54,8 +50,8 @@ Public Class CTests
         Assert.Equal("1", Run("0122", "cu7|new"))
         Run("0123", "cu7|new")
         Assert.Equal("0", Run("0122", "cu7|new"))
-        Assert.Equal("ERROR_AUTHENTICATION_EXPIRED", H5("cu7", "old", "0043", "cu7|old|"))
-        Assert.Equal("1", H5("cu7", "new", "0043", "cu7|new|"))
+        Assert.Equal("ERROR_AUTHENTICATION_EXPIRED", Html5("cu7", "old", "0043", "cu7|old|"))
+        Assert.Equal("1", Html5("cu7", "new", "0043", "cu7|new|"))
     End Sub
 
     <Fact>

@@ -20,6 +20,10 @@ Public Module Helpers
         Return Post("ReturnValue", "Key", strKey, "Cmd", strCmd, "Param", strParam)
     End Function
 
+    Public Function Html5(ByVal strUser As String, ByVal strSess As String, ByVal strCmd As String, ByVal strParam As String, Optional ByVal strKey As String = "backend") As String
+        Return Post("Html5ReturnValue", "strUserId", strUser, "strSessionWebId", strSess, "strKeyAuth", strKey, "strCmd", strCmd, "strParam", strParam)
+    End Function
+
     ' Runs statements in one of the service's databases (prs, psims, tfex, afet, html5, newcustomer); answers the first value read.
     Public Function Sql(ByVal strDB As String, ByVal strSql As String) As String
         Using conn As New MySql.Data.MySqlClient.MySqlConnection("server=127.0.0.1;user id=backend;password=backend;database=" & strDB)

@@ -1,13 +1,11 @@
 Public Class PTests
     Private ReadOnly k As String = "PK" & Guid.NewGuid().ToString("N")
 
-    ' A command sent with the key k by the open web session of puser1.
+    ' A command sent with the key k by the web session of puser1, which the test opens.
     Private Function H5(ByVal strCmd As String, ByVal strParam As String) As String
-        Sql("html5", "replace into tbl_trans_authentication values ('puser1', 'pweb1')")
-        Return Post("Html5ReturnValue", "strUserId", "PUser1", "strSessionWebId", "pweb1", "strKeyAuth", k, "strCmd", strCmd, "strParam", strParam)
+        Return Html5("PUser1", "pweb1", strCmd, strParam, k)
     End Function
 
-    ' The first field of a query's first row (Helpers has no reading call).
     <Fact>
     Public Sub SmartAlertsAndTheirEmail()
         Sql("newcustomer", "delete from tbl_smart_alert_email where user_id = 'puser1'; delete from tbl_smart_alert where user_id = 'puser1'; insert into tbl_smart_alert values ('puser1', 'PSYM1', 'Up', '2025-01-02 10:00'), ('puser1', 'PSYM1', 'Down', '2025-01-03 10:00')")
@@ -27,6 +25,7 @@ Public Class PTests
     <Fact>
     Public Sub UsageLogsAreReadBackAndRequestsWritten()
         Dim strToday = Now.ToString("yyyy-MM-dd")
+        Sql("html5", "replace into tbl_trans_authentication values ('puser1', 'pweb1')")
         H5("078", "PSYM1|2020|2020")
         Assert.Contains(k & "|DividendAnalysis|PSYM1|" & strToday, H5("0146", strToday))
         H5("0136", "MACD")
@@ -37,6 +36,7 @@ Public Class PTests
 
     <Fact>
     Public Sub CassandraLogKeepsTheRequest()
+        Sql("html5", "replace into tbl_trans_authentication values ('puser1', 'pweb1')")
         Assert.Equal("1", H5("HTML097", "x|y"))
         Dim strFile = IO.Path.Combine(IO.Path.GetTempPath(), "cassandra-127.0.0.1", "log_request")
         Assert.Contains(String.Join(vbTab, k, "puser1", "HTML097", "x|y"), IO.File.ReadAllText(strFile))
