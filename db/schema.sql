@@ -54,16 +54,16 @@ CREATE TABLE IF NOT EXISTS newcustomer.tbl_log_request_length (key_auth VARCHAR(
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_log_user_interest_symbol (key_auth VARCHAR(100), feature VARCHAR(50), symbol VARCHAR(200), log_time DATETIME);
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_log_superior (key_auth VARCHAR(100), code INT, log_time DATETIME);
 
--- B. Utility commands and file web methods
+-- Utility commands and file web methods
 CREATE TABLE IF NOT EXISTS prs.tbl_query_meaning (cmd VARCHAR(50) PRIMARY KEY, meaning VARCHAR(500));
 
--- C. Sign-in sessions, take-over and i2Trade accounts
+-- Sign-in sessions, take-over and i2Trade accounts
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_session_log_user (id INT AUTO_INCREMENT PRIMARY KEY, user_id VARCHAR(50),
   key_auth VARCHAR(100), status VARCHAR(10), log_time DATETIME);
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_i2trade_account (user_id VARCHAR(50), broker_id VARCHAR(10), account_no VARCHAR(30),
   account_type VARCHAR(10), PRIMARY KEY (user_id, account_no));
 
--- D. Permissions, app configuration, brokers and initial data
+-- Permissions, app configuration, brokers and initial data
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_config_item (owner VARCHAR(50), kind VARCHAR(20), name VARCHAR(50), value VARCHAR(200),
   PRIMARY KEY (owner, kind, name));
 CREATE TABLE IF NOT EXISTS html5.tbl_config_item LIKE newcustomer.tbl_config_item;
@@ -74,7 +74,7 @@ CREATE TABLE IF NOT EXISTS newcustomer.tbl_broker (broker_id VARCHAR(10) PRIMARY
   admin_service VARCHAR(200) NOT NULL DEFAULT '');
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_broker_message (broker_id VARCHAR(10), msg_time DATETIME, message VARCHAR(1000));
 
--- E. News, IR and video
+-- News, IR and video
 -- News and IR (PSIMS); live shows, videos and the news read log (NEWCUSTOMER).
 CREATE TABLE IF NOT EXISTS psims.tbl_news (news_id INT PRIMARY KEY, news_date DATETIME, symbol VARCHAR(20), source VARCHAR(20),
   news_type VARCHAR(20), category VARCHAR(20), headline VARCHAR(500), content TEXT);
@@ -88,7 +88,7 @@ CREATE TABLE IF NOT EXISTS newcustomer.tbl_video (video_id INT PRIMARY KEY, cate
   video_date DATETIME, views INT);
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_log_news (user_id VARCHAR(50), news_id INT, symbol VARCHAR(20), source VARCHAR(20), log_time DATETIME);
 
--- F. SET quotes, bid/offer and symbol information
+-- SET quotes, bid/offer and symbol information
 CREATE TABLE IF NOT EXISTS prs.tbl_index_member (index_symbol VARCHAR(20), symbol VARCHAR(20), PRIMARY KEY (index_symbol, symbol));
 CREATE TABLE IF NOT EXISTS prs.tbl_warrant (symbol VARCHAR(20) PRIMARY KEY, underlying VARCHAR(20), exercise_price DECIMAL(12,2),
   exercise_ratio DECIMAL(12,4), expire_date DATE);
@@ -99,25 +99,22 @@ CREATE TABLE IF NOT EXISTS psims.tbl_director (symbol VARCHAR(20), seq INT, name
   position_th VARCHAR(200), position_en VARCHAR(200), PRIMARY KEY (symbol, seq));
 CREATE TABLE IF NOT EXISTS afet.tbl_symbol_toru (symbol VARCHAR(30) PRIMARY KEY);
 
--- G. SET indices, sectors, impact and world markets
+-- SET indices, sectors, impact and world markets
 -- World markets: kind I index, X exchange rate, C commodity.
 CREATE TABLE IF NOT EXISTS prs.tbl_world_market (symbol VARCHAR(20) PRIMARY KEY, kind CHAR(1), prior DECIMAL(14,4), last DECIMAL(14,4), last_update DATETIME);
 
--- H. Market status, trading calendar, symbol lists and trade summaries
+-- Market status, trading calendar, symbol lists and trade summaries
 CREATE TABLE IF NOT EXISTS prs.tbl_market_status (market VARCHAR(10) PRIMARY KEY, status VARCHAR(10), last_update DATETIME);
 CREATE TABLE IF NOT EXISTS prs.tbl_market_status_ref (market VARCHAR(10), status VARCHAR(10), description VARCHAR(100), PRIMARY KEY (market, status));
 CREATE TABLE IF NOT EXISTS prs.tbl_trading_session (market VARCHAR(10), session VARCHAR(10), start_time TIME, end_time TIME, PRIMARY KEY (market, session));
 -- Holidays of a market (SET, TFEX) or of a symbol with a calendar of its own.
 CREATE TABLE IF NOT EXISTS prs.tbl_holiday (symbol VARCHAR(30), holiday DATE, description VARCHAR(200), PRIMARY KEY (symbol, holiday));
--- Reported trades: PT put-through, BT block trade.
 
--- I. Rankings and most active
+-- Rankings and most active
 CREATE TABLE IF NOT EXISTS prs.tbl_nvdr_trade (symbol VARCHAR(20), trade_date DATE, buy_volume BIGINT, sell_volume BIGINT,
   buy_value DECIMAL(20,2), sell_value DECIMAL(20,2), PRIMARY KEY (symbol, trade_date));
--- Group M's tables, as M's part makes them.
 
-
--- J. TFEX and AFET derivatives
+-- TFEX and AFET derivatives
 CREATE TABLE IF NOT EXISTS tfex.tbl_bid_offer (symbol VARCHAR(30), side CHAR(1), level INT, price DECIMAL(12,2), volume BIGINT,
   PRIMARY KEY (symbol, side, level));
 CREATE TABLE IF NOT EXISTS tfex.tbl_trade_log (id INT AUTO_INCREMENT PRIMARY KEY, symbol VARCHAR(30), trade_time DATETIME,
@@ -128,17 +125,17 @@ CREATE TABLE IF NOT EXISTS afet.tbl_series (symbol VARCHAR(30) PRIMARY KEY, prio
   high DECIMAL(12,2), low DECIMAL(12,2), last DECIMAL(12,2), settle DECIMAL(12,2), volume BIGINT, oi BIGINT, last_update DATETIME);
 CREATE TABLE IF NOT EXISTS afet.tbl_bid_offer LIKE tfex.tbl_bid_offer;
 
--- K. Graphs, trade log and price analysis
+-- Graphs, trade log and price analysis
 CREATE TABLE IF NOT EXISTS prs.tbl_graph_command (command VARCHAR(20) PRIMARY KEY, description VARCHAR(200));
 
--- L. Technical scans and indicators
+-- Technical scans and indicators
 CREATE TABLE IF NOT EXISTS prs.tbl_total_scan (scan_id INT PRIMARY KEY, name VARCHAR(100), description VARCHAR(500));
 CREATE TABLE IF NOT EXISTS prs.tbl_total_scan_parameter (scan_id INT, param VARCHAR(50), name VARCHAR(100), default_value VARCHAR(50),
   PRIMARY KEY (scan_id, param));
 CREATE TABLE IF NOT EXISTS prs.tbl_total_scan_element (element VARCHAR(50) PRIMARY KEY, description VARCHAR(200));
 CREATE TABLE IF NOT EXISTS prs.tbl_indicator_maker (name VARCHAR(50) PRIMARY KEY, formula VARCHAR(500));
 
--- M. Fundamentals and financial analysis
+-- Fundamentals and financial analysis
 CREATE TABLE IF NOT EXISTS psims.tbl_dividend (symbol VARCHAR(20), year INT, xd_date DATE, dps DECIMAL(12,4), PRIMARY KEY (symbol, xd_date));
 CREATE TABLE IF NOT EXISTS psims.tbl_form56 (symbol VARCHAR(20), year INT, url VARCHAR(300), PRIMARY KEY (symbol, year));
 CREATE TABLE IF NOT EXISTS psims.tbl_form246 (symbol VARCHAR(20), report_date DATE, holder VARCHAR(200), action VARCHAR(20), percent DECIMAL(8,4));
@@ -146,7 +143,7 @@ CREATE TABLE IF NOT EXISTS psims.tbl_forecast (symbol VARCHAR(20), year INT, bro
 CREATE TABLE IF NOT EXISTS psims.tbl_fg_score (symbol VARCHAR(20), year INT, quarter INT, f_score INT, g_score INT, PRIMARY KEY (symbol, year, quarter));
 CREATE TABLE IF NOT EXISTS psims.tbl_fundamental_status (code VARCHAR(20) PRIMARY KEY, detail VARCHAR(500));
 
--- N. Mutual funds
+-- Mutual funds
 -- Mutual funds, their NAV by date, the screener's choices and the log of fund tags asked for.
 CREATE TABLE IF NOT EXISTS psims.tbl_fund (fund_code VARCHAR(30) PRIMARY KEY, name VARCHAR(200), category VARCHAR(50), broker VARCHAR(100));
 CREATE TABLE IF NOT EXISTS psims.tbl_fund_nav (fund_code VARCHAR(30), nav_date DATE, nav DECIMAL(14,4), PRIMARY KEY (fund_code, nav_date));
@@ -154,7 +151,7 @@ CREATE TABLE IF NOT EXISTS psims.tbl_fund_screener_parameter (param_group VARCHA
   PRIMARY KEY (param_group, code));
 CREATE TABLE IF NOT EXISTS psims.tbl_log_fund_tag (tag VARCHAR(100), log_time DATETIME);
 
--- O. Templates and HTML5 layouts
+-- Templates and HTML5 layouts
 CREATE TABLE IF NOT EXISTS html5.tbl_template (user_id VARCHAR(50), template_type VARCHAR(50), template_name VARCHAR(100),
   template_data MEDIUMTEXT, update_time DATETIME, PRIMARY KEY (user_id, template_type, template_name));
 CREATE TABLE IF NOT EXISTS html5.tbl_html5_user (user_id VARCHAR(50) PRIMARY KEY, template MEDIUMTEXT, set_flow CHAR(1),
@@ -162,7 +159,7 @@ CREATE TABLE IF NOT EXISTS html5.tbl_html5_user (user_id VARCHAR(50) PRIMARY KEY
 CREATE TABLE IF NOT EXISTS html5.tbl_startup_window (user_id VARCHAR(50), template_name VARCHAR(100), window_id VARCHAR(50),
   window_type VARCHAR(50), window_config TEXT, PRIMARY KEY (user_id, template_name, window_id));
 
--- P. Smart alerts, message box, usage logs and data feeds
+-- Smart alerts, message box, usage logs and data feeds
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_smart_alert (user_id VARCHAR(50), symbol VARCHAR(20), message VARCHAR(500), alert_time DATETIME);
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_smart_alert_email (user_id VARCHAR(50) PRIMARY KEY, email VARCHAR(200));
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_alert_memo (code VARCHAR(20) PRIMARY KEY, memo VARCHAR(500));
@@ -175,7 +172,7 @@ CREATE TABLE IF NOT EXISTS newcustomer.tbl_log_send_order (user_id VARCHAR(50), 
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_log_graph_indicator (key_auth VARCHAR(100), indicator VARCHAR(50), log_time DATETIME);
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_log_stock_pickup (user_id VARCHAR(50), pickup VARCHAR(100), log_time DATETIME);
 
--- Q. Trade line orders
+-- Trade line orders
 CREATE TABLE IF NOT EXISTS newcustomer.tbl_trade_line_order (order_id INT AUTO_INCREMENT PRIMARY KEY, user_id VARCHAR(50),
   account_no VARCHAR(20), symbol VARCHAR(20), side CHAR(1), volume BIGINT, start_date DATE, start_price DECIMAL(12,2),
   end_date DATE, end_price DECIMAL(12,2), expire_date DATE, status VARCHAR(20), KEY (user_id));

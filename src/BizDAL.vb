@@ -173,7 +173,7 @@ Public Class BizDAL
         LogRow("tbl_log_superior", "key_auth, code", Key, intCode)
     End Sub
 
-    ' ==== B. Utility commands and file web methods ====
+    ' ==== Utility commands and file web methods ====
 
     ' Address of the broadcast server.
     Public strBroadcastServerIP As String
@@ -267,7 +267,7 @@ Public Class BizDAL
         If strText.EndsWith("*") Then strText = strText.Substring(0, strText.Length - 1)
     End Sub
 
-    ' ==== C. Sign-in sessions, take-over and i2Trade accounts ====
+    ' ==== Sign-in sessions, take-over and i2Trade accounts ====
 
     ' Days before expiry from which 0139 reminds the user.
     Public strRemindUserExpiredDays As String
@@ -370,7 +370,7 @@ Public Class BizDAL
         Return StampSessionLogUser(strUserId, strDeviceId, "Logout", "")
     End Function
 
-    ' ==== D. Permissions, app configuration, brokers and initial data ====
+    ' ==== Permissions, app configuration, brokers and initial data ====
 
     ' Settings of one kind for an owner (a subscription, user or app) as name|value rows; name "" means all.
     Private Function Config(ByVal strDB As String, ByVal strKind As String, ByVal strOwner As String, ByVal strName As String) As String
@@ -505,7 +505,7 @@ Public Class BizDAL
         Return String.Join("~", GetCurrentDateTime(), GetBrokerList(), GetProductServices(), GetInitialMobileConfig(vValue(0)))
     End Function
 
-    ' ==== E. News, IR and video ====
+    ' ==== News, IR and video ====
 
     Public strMediaHost As String
 
@@ -617,7 +617,7 @@ Public Class BizDAL
         Return GetRows("NEWCUSTOMER", "select distinct category from tbl_video order by category")
     End Function
 
-    ' ==== F. SET quotes, bid/offer and symbol information ====
+    ' ==== SET quotes, bid/offer and symbol information ====
 
     Private ReadOnly arrQuoteField() As String = {"symbol", "market", "sector", "prior", "open", "high", "low", "last", "change", "percent", "volume", "value", "last_update"}
 
@@ -757,7 +757,7 @@ Public Class BizDAL
         Return GetSpreadPrice()
     End Function
 
-    ' ==== G. SET indices, sectors, impact and world markets ====
+    ' ==== SET indices, sectors, impact and world markets ====
 
     Private Const IndexChgCols As String = "symbol,prior,last,last-prior,round((last-prior)*100/prior,2)"
     Private Const IndexCols As String = IndexChgCols & ",open,high,low,volume,value"
@@ -881,7 +881,7 @@ Public Class BizDAL
         Return WorldMarketRows("C")
     End Function
 
-    ' ==== H. Market status, trading calendar, symbol lists and trade summaries ====
+    ' ==== Market status, trading calendar, symbol lists and trade summaries ====
 
     ' Open of the first day, highest high, lowest low and close of the last day of the daily rows grouped.
     Private Const BarCols As String = "substring_index(group_concat(open order by trade_date),',',1),max(high),min(low),substring_index(group_concat(close order by trade_date desc),',',1)"
@@ -997,7 +997,7 @@ Public Class BizDAL
         Return GetTradeReportSummary("BT", "", "")
     End Function
 
-    ' ==== I. Rankings and most active ====
+    ' ==== Rankings and most active ====
 
     ' Stocks of a market and security type ("" for any), ranked by value, volume, gainer or loser; rows as GetPriceSET.
     Public Function GetMostActiveSET(ByVal strMarket As String, ByVal strMeasure As String, ByVal intTop As Integer, ByVal Key As String, ByVal strSecType As String, ByVal blnParam5 As Boolean) As String
@@ -1094,7 +1094,7 @@ Public Class BizDAL
         Return GetRows("PRS", "select symbol, round(sum(buy_value)/sum(buy_volume),2), round(sum(sell_value)/sum(sell_volume),2), sum(buy_volume-sell_volume) from tbl_nvdr_trade where symbol=@p0 and trade_date between @p1 and @p2 group by symbol", strSymbol, strFrom, strTo)
     End Function
 
-    ' ==== J. TFEX and AFET derivatives ====
+    ' ==== TFEX and AFET derivatives ====
 
     ' Quotes of the listed series, in the order asked.
     Private Function Quote(ByVal strDB As String, ByVal strSymbols As String) As String
@@ -1237,7 +1237,7 @@ Public Class BizDAL
         Return GetRows("TFEX", "select price, sum(volume)" & TradeWhere & SideTimeWhere & " group by price order by price desc", strSymbol, strDate, strDate, strSide, strFrom, strTo)
     End Function
 
-    ' ==== K. Graphs, trade log and price analysis ====
+    ' ==== Graphs, trade log and price analysis ====
 
     Private Const TradeWhere As String = " from tbl_trade_log where symbol=@p0 and date(trade_time) between @p1 and @p2"
     Private Const SideTimeWhere As String = " and (@p3 = '0' or side = @p3) and (@p4 = '' or time(trade_time) >= @p4) and (@p5 = '' or time(trade_time) <= @p5)"
@@ -1355,7 +1355,7 @@ Public Class BizDAL
         Return Beta("symbol in (select symbol from tbl_stock where sector=@p0)", strSector, strFrom, strTo)
     End Function
 
-    ' ==== L. Technical scans and indicators ====
+    ' ==== Technical scans and indicators ====
 
     ' Rows of tbl_daily_price with v: SMA of close, HHV of high or LLV of low over the days up to each (strN binds days-1),
     ' k: rows in that window, m: the symbol's last date.
@@ -1415,7 +1415,7 @@ Public Class BizDAL
         Return GetRows("PRS", "select element,description from tbl_total_scan_element order by 1")
     End Function
 
-    ' ==== M. Fundamentals and financial analysis ====
+    ' ==== Fundamentals and financial analysis ====
 
     Private Const STATEMENT As String = "revenue, net_profit, total_assets, total_liabilities, equity, eps, book_value"
     Private Const YEARS As String = "year between @p1 and @p2"
@@ -1552,7 +1552,7 @@ Public Class BizDAL
         Return "PE|" & JoinD(Zone(lst, 2, dblRate)) & "^PBV|" & JoinD(Zone(lst, 3, dblRate))
     End Function
 
-    ' ==== N. Mutual funds ====
+    ' ==== Mutual funds ====
 
     Public strFundFactSheetUrl As String
 
@@ -1601,7 +1601,7 @@ Public Class BizDAL
         Return ExecSql("PSIMS", "insert into tbl_log_fund_tag (tag, log_time) values (@p0, now())", strTag)
     End Function
 
-    ' ==== O. Templates and HTML5 layouts ====
+    ' ==== Templates and HTML5 layouts ====
 
     Public Function GetUploadDownloadTemplate(ByVal strUserId As String, ByVal strType As String, ByVal strName As String) As String
         Return GetRows("HTML5", "select template_type, template_name, template_data, update_time from tbl_template where user_id = @p0 and (@p1 = '' or template_type = @p1) and (@p2 = '' or template_name = @p2) order by template_type, template_name", strUserId, strType, strName)
@@ -1682,7 +1682,7 @@ Public Class BizDAL
         Return ExecSql("HTML5", "delete from tbl_startup_window where user_id = @p0 and window_id = @p1", strUserId, strWindowId)
     End Function
 
-    ' ==== P. Smart alerts, message box, usage logs and data feeds ====
+    ' ==== Smart alerts, message box, usage logs and data feeds ====
 
     ' Host of the Cassandra log store.
     Public strCassandraIP As String
@@ -1782,7 +1782,7 @@ Public Class BizDAL
         Return GetRows("PRS", "select symbol, prior, open, high, low, last, volume, value, last_update from tbl_stock where last_update >= curdate() and @p0 in ('', symbol) and @p1 in ('', market) order by symbol", strSymbol, strMarket)
     End Function
 
-    ' ==== Q. Trade line orders ====
+    ' ==== Trade line orders ====
 
     ' A trade line order: an order on a symbol sent when the price crosses the line from (start_date, start_price) to
     ' (end_date, end_price), until expire_date. Its status is NEW, SENT, CANCEL, EXPIRED or what 0007 sets.

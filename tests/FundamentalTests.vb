@@ -1,4 +1,4 @@
-Public Class MTests
+Public Class FundamentalTests
 
     Private Sub Statements()
         Sql("psims", "delete from tbl_financial where symbol = 'MSYM1'; insert into tbl_financial (symbol, year, quarter, revenue, net_profit, eps, book_value) values ('MSYM1', 2021, 0, 1000, 100, 1, 10), ('MSYM1', 2022, 0, 1200, 150, 1.5, 11), ('MSYM1', 2023, 0, 1500, 300, 3, 12), ('MSYM1', 2023, 1, 400, 80, 0.8, 12)")

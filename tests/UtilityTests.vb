@@ -1,4 +1,4 @@
-Public Class BTests
+Public Class UtilityTests
 
     Private Shared Function Bytes(ByVal strMethod As String, ByVal strArg As String, ByVal strName As String) As String
         Return Text.Encoding.UTF8.GetString(Convert.FromBase64String(Post(strMethod, strArg, strName)))

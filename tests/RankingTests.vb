@@ -1,4 +1,4 @@
-Public Class ITests
+Public Class RankingTests
 
     ' The first field of each row.
     Private Shared Function Symbols(ByVal s As String) As String

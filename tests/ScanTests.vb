@@ -1,4 +1,4 @@
-Public Class LTests
+Public Class ScanTests
 
     ' LSYM1 rises, LSYM2 falls; both in market LMKT.
     Private Sub Prices()

@@ -1,4 +1,4 @@
-Public Class DTests
+Public Class ConfigTests
 
     Private Sub Setup()
         Sql("newcustomer", "replace into tbl_user (user_id, password, subscribe_code, expire_date) values ('du1', 'pw', 'D-SUB', curdate() + interval 9 day), ('du2', 'pw', 'D-SUB', curdate() - interval 1 day)")

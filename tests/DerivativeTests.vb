@@ -1,4 +1,4 @@
-Public Class JTests
+Public Class DerivativeTests
 
     Private Sub Series()
         Sql("prs", "replace into tbl_index (symbol, prior, last) values ('JSET50', 895, 900)")

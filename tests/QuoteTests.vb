@@ -1,4 +1,4 @@
-Public Class FTests
+Public Class QuoteTests
 
     ' Base64 of GZip, as a client sends it.
     <Fact>

@@ -1,4 +1,4 @@
-Public Class KTests
+Public Class GraphTests
 
     Private Sub Prices(ByVal strSymbol As String, ByVal strRows As String)
         Sql("prs", "delete from tbl_daily_price where symbol='" & strSymbol & "'; insert into tbl_daily_price (symbol,trade_date,open,high,low,close,volume) values " & strRows)

@@ -1,4 +1,4 @@
-Public Class CTests
+Public Class SessionTests
 
     Private Sub User(ByVal strId As String, ByVal intDays As Integer)
         Sql("newcustomer", "replace into tbl_user (user_id, password, full_name, expire_date, nick_name) values ('" & strId & "', 'pw', 'F', curdate() + interval " & intDays & " day, 'nick')")

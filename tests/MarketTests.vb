@@ -1,4 +1,4 @@
-Public Class HTests
+Public Class MarketTests
 
     <Fact>
     Public Sub MarketStatusOfAllAndOfOneMarket()

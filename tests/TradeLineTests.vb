@@ -1,4 +1,4 @@
-Public Class QTests
+Public Class TradeLineTests
 
     <Fact>
     Public Sub OrderLife()

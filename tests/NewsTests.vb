@@ -1,4 +1,4 @@
-Public Class ETests
+Public Class NewsTests
 
     <Fact>
     Public Sub NewsListBySymbolRowsAndDays()

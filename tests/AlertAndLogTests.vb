@@ -1,4 +1,4 @@
-Public Class PTests
+Public Class AlertAndLogTests
     Private ReadOnly k As String = "PK" & Guid.NewGuid().ToString("N")
 
     ' A command sent with the key k by the web session of puser1, which the test opens.

@@ -1,4 +1,4 @@
-Public Class OTests
+Public Class TemplateTests
 
     <Fact>
     Public Sub UserTemplateAddEditReadDelete()

@@ -1,4 +1,4 @@
-Public Class GTests
+Public Class IndexTests
 
     Private Sub Seed()
         Sql("prs", "replace into tbl_index (symbol,prior,last) values ('GSEC',100,102.5),('GX50',100,102.5),('GSEC2',50,50),('GIND',200,205);" &

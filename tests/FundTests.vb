@@ -1,4 +1,4 @@
-Public Class NTests
+Public Class FundTests
 
     Private Sub PutFunds()
         Sql("psims", "replace into tbl_fund values ('NF1', 'Fund one', 'NEQ', 'NB1'), ('NF2', 'Fund two', 'NEQ', 'NB2'), ('NF3', 'Fund three', 'NBOND', 'NB1'); " &
