@@ -1331,9 +1331,9 @@ Public Class BizDAL
         Return PctReturn(strSymbol, strMonths) & "|" & PctReturn("SET", strMonths)
     End Function
 
-    ' Symbols whose volume on the date compares (IsType) to ratio times the five-day average volume, up to that day or the five before it.
-    Public Function GetCompareAvgVol5(ByVal strDate As String, ByVal strRatio As String, ByVal strParam2 As String, ByVal strParam3 As String, ByVal strParam4 As String, ByVal strParam5 As String, ByVal blnIsBehindDate As Boolean, ByVal IsType As String) As String
-        Return GetRows("PRS", "select symbol,volume,round(a,2),round(volume/a,2) from (select symbol,trade_date,volume,avg(volume) over (partition by symbol order by trade_date rows between " & If(blnIsBehindDate, "5 preceding and 1 preceding", "4 preceding and current row") & ") a from tbl_daily_price where trade_date<=@p0) t where trade_date=@p0 and volume" & SqlOp(IsType) & "@p1*a order by 1", strDate, Val(strRatio))
+    ' Symbols whose volume on the date compares (strOp) to ratio times the five-day average volume, up to that day or the five before it.
+    Public Function GetCompareAvgVol5(ByVal strDate As String, ByVal strRatio As String, ByVal strParam2 As String, ByVal strParam3 As String, ByVal strParam4 As String, ByVal strParam5 As String, ByVal blnIsBehindDate As Boolean, ByVal strOp As String) As String
+        Return GetRows("PRS", "select symbol,volume,round(a,2),round(volume/a,2) from (select symbol,trade_date,volume,avg(volume) over (partition by symbol order by trade_date rows between " & If(blnIsBehindDate, "5 preceding and 1 preceding", "4 preceding and current row") & ") a from tbl_daily_price where trade_date<=@p0) t where trade_date=@p0 and volume" & SqlOp(strOp) & "@p1*a order by 1", strDate, Val(strRatio))
     End Function
 
     ' Of the last n days: up days, down days, unchanged days, percent up.

@@ -171,7 +171,7 @@ Public Class Service
                 End If
 
                 Dim strCmdCache As String = Cmd
-                Dim strTime As Integer = 0
+                Dim intCacheSeconds As Integer = 0
 
                 If Cmd.IndexOf("#") <> -1 Then
                     blnFlag = True
@@ -235,7 +235,7 @@ Public Class Service
                                 Else
                                     str = _biz.GetIndexValue(vValue(0), vValue(1))
                                 End If
-                                strTime = 10
+                                intCacheSeconds = 10
                             End If
 
                         Case "106"
@@ -274,7 +274,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetListIndexBroadTFEX
-                                strTime = 60
+                                intCacheSeconds = 60
                             End If
 
                         Case "121"
@@ -343,11 +343,11 @@ Public Class Service
                                     If str Is Nothing Then str = ""
                                     str = str.Trim
                                     strCmdCache = strCache
-                                    strTime = 15
+                                    intCacheSeconds = 15
                                 End If
                             Else ' Cache Disabled
                                 str = "This cmd was cancelled, Please contact administrator for more information."
-                                strTime = 0
+                                intCacheSeconds = 0
                             End If
 
                         Case "001"
@@ -532,7 +532,7 @@ Public Class Service
                                 End If
 
                                 'clsGraphUser_2014
-                                Dim intLogUsageGraphIsSupport As Boolean = False
+                                Dim blnLogUsageGraphIsSupport As Boolean = False
                                 Try
                                     If _biz.strKeepLogGraphUser2014 = "Y" Then
                                         Dim request As HttpRequest = Web.HttpContext.Current.Request
@@ -557,7 +557,7 @@ Public Class Service
                                 Catch ex As Exception
                                     _biz.DetectErrorMsg(ex, System.Reflection.MethodBase.GetCurrentMethod.ToString() & " : " & ex.Message)
                                 End Try
-                                Dim blnIsYearly As Boolean
+                                Dim blnIsTrapIPAddress As Boolean
                                 Try
                                     If _biz.strUseTrapFakeData <> "" AndAlso _biz.strUseTrapFakeData.Trim.ToUpper = "Y" AndAlso _biz.strTrapIPAddress <> "" AndAlso _biz.strTrapIPAddress.Trim <> "" Then
                                         Dim IPAddress() As String = Split(_biz.strTrapIPAddress.Trim.ToLower, ";", , CompareMethod.Text)
@@ -570,22 +570,22 @@ Public Class Service
                                         Dim request As HttpRequest = Web.HttpContext.Current.Request
                                         Dim strClientIpAddress As String = request.ServerVariables("HTTP_CLIENT_IP")
                                         If ListIpAddress.Contains(strClientIpAddress) Then
-                                            blnIsYearly = True
+                                            blnIsTrapIPAddress = True
                                         End If
                                     End If
                                 Catch ex As Exception
                                     _biz.DetectErrorMsg(ex, System.Reflection.MethodBase.GetCurrentMethod.ToString() & " : " & ex.Message)
                                 End Try
 
-                                If blnIsYearly = False Then
+                                If blnIsTrapIPAddress = False Then
                                     _biz.KeepLogUserInterestSymbol(Key, BizDAL.FeatureType.Graph, vValue(0))
-                                    str = _biz.GetGraphNormalData_ImproveCache(vValue(0), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, intLogUsageGraphIsSupport, blnIsGetData_VPD, bIsUseSymbolPicker, blnIsSupportCreditBalance, blnIsRunHnxFromMTR, blnIsRunTrnFromMTR)
+                                    str = _biz.GetGraphNormalData_ImproveCache(vValue(0), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, blnLogUsageGraphIsSupport, blnIsGetData_VPD, bIsUseSymbolPicker, blnIsSupportCreditBalance, blnIsRunHnxFromMTR, blnIsRunTrnFromMTR)
                                 Else
                                     Dim ChangeTime As String = Now.ToString("HHmmss")
                                     If (CDbl(ChangeTime) >= CDbl("100000")) AndAlso (CDbl(ChangeTime) <= CDbl("170000")) Then
                                         str = _biz.GetGraphNormalDummyData(vValue(0).Trim.ToUpper, vValue(3))
                                     Else
-                                        str = _biz.GetGraphNormalData_ImproveCacheDummy(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, intLogUsageGraphIsSupport, False)
+                                        str = _biz.GetGraphNormalData_ImproveCacheDummy(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, blnLogUsageGraphIsSupport, False)
                                     End If
 
                                 End If
@@ -712,7 +712,7 @@ Public Class Service
                                 End If
 
                                 'clsGraphUser_2014
-                                Dim intLogUsageGraphIsSupport As Boolean = False
+                                Dim blnLogUsageGraphIsSupport As Boolean = False
                                 Try
                                     If _biz.strKeepLogGraphUser2014 = "Y" Then
                                         Dim request As HttpRequest = Web.HttpContext.Current.Request
@@ -737,7 +737,7 @@ Public Class Service
                                 Catch ex As Exception
                                     _biz.DetectErrorMsg(ex, System.Reflection.MethodBase.GetCurrentMethod.ToString() & " : " & ex.Message)
                                 End Try
-                                Dim blnIsYearly As Boolean
+                                Dim blnIsTrapIPAddress As Boolean
                                 Try
                                     If _biz.strUseTrapFakeData <> "" AndAlso _biz.strUseTrapFakeData.Trim.ToUpper = "Y" AndAlso _biz.strTrapIPAddress <> "" AndAlso _biz.strTrapIPAddress.Trim <> "" Then
                                         Dim IPAddress() As String = Split(_biz.strTrapIPAddress.Trim.ToLower, ";", , CompareMethod.Text)
@@ -750,22 +750,22 @@ Public Class Service
                                         Dim request As HttpRequest = Web.HttpContext.Current.Request
                                         Dim strClientIpAddress As String = request.ServerVariables("HTTP_CLIENT_IP")
                                         If ListIpAddress.Contains(strClientIpAddress) Then
-                                            blnIsYearly = True
+                                            blnIsTrapIPAddress = True
                                         End If
                                     End If
                                 Catch ex As Exception
                                     _biz.DetectErrorMsg(ex, System.Reflection.MethodBase.GetCurrentMethod.ToString() & " : " & ex.Message)
                                 End Try
 
-                                If blnIsYearly = False Then
+                                If blnIsTrapIPAddress = False Then
                                     _biz.KeepLogUserInterestSymbol(Key, BizDAL.FeatureType.Graph, vValue(0))
-                                    str = _biz.GetGraphNormalData_ImproveCache(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, intLogUsageGraphIsSupport, blnIsGetData_VPD, bIsUseSymbolPicker, blnIsSupportCreditBalance, blnIsRunHnxFromMTR, blnIsRunTrnFromMTR)
+                                    str = _biz.GetGraphNormalData_ImproveCache(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, blnLogUsageGraphIsSupport, blnIsGetData_VPD, bIsUseSymbolPicker, blnIsSupportCreditBalance, blnIsRunHnxFromMTR, blnIsRunTrnFromMTR)
                                 Else
                                     Dim ChangeTime As String = Now.ToString("HHmmss")
                                     If (CDbl(ChangeTime) >= CDbl("100000")) AndAlso (CDbl(ChangeTime) <= CDbl("170000")) Then
                                         str = _biz.GetGraphNormalDummyData(vValue(0).Trim.ToUpper, vValue(3))
                                     Else
-                                        str = _biz.GetGraphNormalData_ImproveCacheDummy(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, intLogUsageGraphIsSupport, False)
+                                        str = _biz.GetGraphNormalData_ImproveCacheDummy(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, blnLogUsageGraphIsSupport, False)
                                     End If
                                 End If
                             End If
@@ -867,8 +867,8 @@ Public Class Service
                                     strNumDayBack = vValue(25)
                                 End If
 
-                                Dim intLogUsageGraphIsSupport As Boolean = False
-                                str = _biz.GetGraphNormalData_ImproveCacheDummy(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, intLogUsageGraphIsSupport, True)
+                                Dim blnLogUsageGraphIsSupport As Boolean = False
+                                str = _biz.GetGraphNormalData_ImproveCacheDummy(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, blnLogUsageGraphIsSupport, True)
                             End If
 
 
@@ -892,7 +892,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetMarketInfo()
-                                strTime = 3
+                                intCacheSeconds = 3
                             End If
 
                         Case "012"
@@ -917,7 +917,7 @@ Public Class Service
                             Else
 
                                 str = _biz.GetSectorImpact()
-                                strTime = 5
+                                intCacheSeconds = 5
                             End If
                         Case "014"
                             Using clsPrsL1 As New TorneRel.Libraries.Database.MySQLConnector(_biz.strUsername, _biz.strPassword, _biz.strDB_PRS_IP)
@@ -948,7 +948,7 @@ Public Class Service
                             Else
 
                                 str = _biz.GetForeignIndex
-                                strTime = 5
+                                intCacheSeconds = 5
                             End If
                         Case "021"
                             Dim s As String = ""
@@ -962,7 +962,7 @@ Public Class Service
 
                             Else
                                 str = _biz.GetForeignExchange
-                                strTime = 5
+                                intCacheSeconds = 5
                             End If
                         Case "022"
                             Dim s As String = ""
@@ -976,7 +976,7 @@ Public Class Service
 
                             Else
                                 str = _biz.GetCommodities
-                                strTime = 5
+                                intCacheSeconds = 5
                             End If
                         Case "023"
                             str = _biz.GetSectoralIndices()
@@ -994,7 +994,7 @@ Public Class Service
                             If s <> "" Then
                                 str = s
                             Else
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "026"
                             Dim s As String = ""
@@ -1007,7 +1007,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetLastOddLot()
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "027"
                             str = _biz.GetSecReconcile(vValue(0))
@@ -1022,7 +1022,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetCompareDate()
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "029"
                             str = _biz.GetPriceSET50SET100(vValue(0))
@@ -1091,7 +1091,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetSpeard()
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
 
                         Case "047"
@@ -1136,7 +1136,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetTFEXPortfolioConstants()
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "050"
                             str = _biz.GetLastPriceAFETPortfolio(vValue(0))
@@ -1175,7 +1175,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetDefaultSymbol
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "063"
                             Dim s As String = ""
@@ -1188,7 +1188,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetSpreadPrice
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "064"
                             str = _biz.GetPrevSET50()
@@ -1226,7 +1226,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetIndexBoardRefStatus
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "072"
                             Dim s As String = ""
@@ -1239,7 +1239,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetIndexBoardMarketStatus
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "073"
                             str = _biz.GetTradingHours_old()
@@ -1256,7 +1256,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetAlertSettingMemo()
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
 
                         Case "077"
@@ -1270,7 +1270,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetGraphMaxDescription
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "078"
                             _biz.KeepLogUserInterestSymbol(Key, BizDAL.FeatureType.DividendAnalysis, vValue(0))
@@ -1287,10 +1287,10 @@ Public Class Service
                             str = _biz.GetVolumeAtPriceTFEX(Key, vValue(0), vValue(1), vValue(2), vValue(3), vValue(4), vValue(5))
                         Case "083"
                             Dim blnIsBehindDate As Boolean = False
-                            Dim IsType As String = ">="
+                            Dim strOp As String = ">="
                             If vValue.Length >= 8 Then
                                 If vValue(7) <> "" Then
-                                    IsType = vValue(7)
+                                    strOp = vValue(7)
                                 End If
                             End If
                             If vValue.Length >= 7 Then
@@ -1299,7 +1299,7 @@ Public Class Service
                                 End If
                             End If
 
-                            str = _biz.GetCompareAvgVol5(vValue(0), vValue(1), vValue(2), vValue(3), vValue(4), vValue(5), blnIsBehindDate, IsType)
+                            str = _biz.GetCompareAvgVol5(vValue(0), vValue(1), vValue(2), vValue(3), vValue(4), vValue(5), blnIsBehindDate, strOp)
                         Case "084"
                             str = _biz.GetBuySellTrend(vValue(0), vValue(1), vValue(2), vValue(3), vValue(4), vValue(5))
                             If (Key <> "") AndAlso (_biz.KeyAuth <> Key) Then
@@ -1318,7 +1318,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetAtoAtcTime()
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "086"
                             Dim s As String = ""
@@ -1331,7 +1331,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetTradingHours()
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "087"
                             _biz.KeepLogUserInterestSymbol(Key, BizDAL.FeatureType.CombinationSeries, vValue(0))
@@ -1506,7 +1506,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetNewListIndexBroadTFEX(vValue(0))
-                                strTime = 3600
+                                intCacheSeconds = 3600
                             End If
                         Case "0022"
                             Dim s As String = ""
@@ -1519,7 +1519,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetTFEXCreateFormAllSymbol()
-                                strTime = 3600
+                                intCacheSeconds = 3600
                             End If
 
                         Case "0023"
@@ -1607,7 +1607,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetAllMarketCode(vValue(0))
-                                strTime = 3600
+                                intCacheSeconds = 3600
                             End If
                         Case "0046"
                             str = _biz.GetIndexBoardMarketStatusByMarketType(vValue(0))
@@ -1623,7 +1623,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetIndexBoardRefStatusByMarketType(vValue(0))
-                                strTime = 28800
+                                intCacheSeconds = 28800
                             End If
 
 
@@ -1704,7 +1704,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetPlayBackCategory
-                                strTime = 50000
+                                intCacheSeconds = 50000
                             End If
                         Case "0068"
                             str = _biz.GeteFinAppRefreshNewsTime(vValue(0))
@@ -1741,7 +1741,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetMostActiveSETTimestamp
-                                strTime = 300
+                                intCacheSeconds = 300
                             End If
                         Case "0078"
                             str = _biz.GetBrokerListeFinanceThaiApp(vValue(0))
@@ -1781,7 +1781,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetSymBolSetTfex()
-                                strTime = 100000
+                                intCacheSeconds = 100000
                             End If
                         Case "0086"
                             str = _biz.GetShortFinDetail(vValue(0), vValue(1), vValue(2), vValue(3), vValue(4), Key)
@@ -1797,7 +1797,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetLastVideoOnMobileNew()
-                                strTime = 60000
+                                intCacheSeconds = 60000
                             End If
                         Case "0088"
                         Case "0089"
@@ -1819,7 +1819,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetTotalScanInformations
-                                strTime = 1800000
+                                intCacheSeconds = 1800000
                             End If
                         Case "0093"
                             str = _biz.GetUserAccount_i2Trade_Real(vValue(0), vValue(1))
@@ -2012,7 +2012,7 @@ Public Class Service
                                 str = s
                             Else
                                 str = _biz.GetTotalScanParamChangeName
-                                strTime = 1800000
+                                intCacheSeconds = 1800000
                             End If
                         Case "0132"
                             Using m_clsTmp_mysql As New TorneRel.Libraries.Database.MySQL(_biz.strUsername, _biz.strPassword, _biz.strDB_AFET_IP)
@@ -2129,11 +2129,11 @@ Public Class Service
                     End Select
                 End If
 
-                If strTime > 0 Then
+                If intCacheSeconds > 0 Then
                     Try
                         If str Is Nothing Then str = ""
                         str = str.Trim
-                        Context.Cache.Insert(strCmdCache, str, Nothing, DateTime.Now.AddSeconds(strTime), TimeSpan.Zero)
+                        Context.Cache.Insert(strCmdCache, str, Nothing, DateTime.Now.AddSeconds(intCacheSeconds), TimeSpan.Zero)
                     Catch ex As Exception
                         _biz.DetectErrorMsg(ex, System.Reflection.MethodBase.GetCurrentMethod.ToString() & " : " & ex.Message)
                     End Try
