@@ -770,10 +770,10 @@ Public Class BizDAL
     ' Impact of each member of index @p0 (stocks whose market, sector or industry it is, or listed in tbl_index_member), in index points:
     ' (last - prior) * listed_share * index prior / the members' prior market value.
     Private Function ImpactSql(ByVal strSelect As String, ByVal strTail As String) As String
-        Const MEMBER As String = "(@p0 in (s.market,s.sector,s.industry) or s.symbol in (select symbol from tbl_index_member where index_symbol=@p0))"
+        Const MemberWhere As String = "(@p0 in (s.market,s.sector,s.industry) or s.symbol in (select symbol from tbl_index_member where index_symbol=@p0))"
         Return "select " & strSelect & " from (select s.symbol,s.sector,(s.last-s.prior)*s.listed_share*i.prior/t.mv impact from tbl_stock s " &
-            "join tbl_index i on i.symbol=@p0 join (select sum(s.prior*s.listed_share) mv from tbl_stock s where " & MEMBER & ") t " &
-            "where " & MEMBER & ") x " & strTail
+            "join tbl_index i on i.symbol=@p0 join (select sum(s.prior*s.listed_share) mv from tbl_stock s where " & MemberWhere & ") t " &
+            "where " & MemberWhere & ") x " & strTail
     End Function
 
     ' Index rows of the sectors or industries (strCol) of the stocks whose strFilterCol is strValue ("" for all).
@@ -1068,7 +1068,7 @@ Public Class BizDAL
         Return GetFundamentalRanking("0026", strMeasure, intYear, intTop)
     End Function
 
-    Private Const strPrev5NVDR As String = "select distinct trade_date from tbl_nvdr_trade order by trade_date desc limit 5"
+    Private Const Prev5NVDRDatesSql As String = "select distinct trade_date from tbl_nvdr_trade order by trade_date desc limit 5"
 
     ' NVDR trades summed by symbol: buy value, sell value, net, total; args(0) is the number of rows.
     Private Function NVDRRanking(ByVal strWhere As String, ByVal strOrder As String, ByVal ParamArray args() As Object) As String
@@ -1081,12 +1081,12 @@ Public Class BizDAL
     End Function
 
     Public Function GetDateTimeStampPrev5NDVRTradeValueRanking() As String
-        Return GetRows("PRS", strPrev5NVDR)
+        Return GetRows("PRS", Prev5NVDRDatesSql)
     End Function
 
     ' Net NVDR buying (or selling, for "sell") summed over the previous five trading days or from strFrom to strTo.
     Public Function GetAccumulateNVDRRanking(ByVal strSide As String, ByVal intTop As Integer, ByVal strPeriod As String, ByVal strFrom As String, ByVal strTo As String, ByVal strParam5 As String) As String
-        Return NVDRRanking(If(strPeriod = "previous", "trade_date>=(select min(trade_date) from (" & strPrev5NVDR & ") x)", "trade_date between @p1 and @p2"), If(strSide.ToLower = "sell", "4", "4 desc"), intTop, strFrom, strTo)
+        Return NVDRRanking(If(strPeriod = "previous", "trade_date>=(select min(trade_date) from (" & Prev5NVDRDatesSql & ") x)", "trade_date between @p1 and @p2"), If(strSide.ToLower = "sell", "4", "4 desc"), intTop, strFrom, strTo)
     End Function
 
     ' NVDR average buying and selling cost and net volume of a symbol from strFrom to strTo.
@@ -1417,8 +1417,8 @@ Public Class BizDAL
 
     ' ==== Fundamentals and financial analysis ====
 
-    Private Const STATEMENT As String = "revenue, net_profit, total_assets, total_liabilities, equity, eps, book_value"
-    Private Const YEARS As String = "year between @p1 and @p2"
+    Private Const StatementCols As String = "revenue, net_profit, total_assets, total_liabilities, equity, eps, book_value"
+    Private Const YearsWhere As String = "year between @p1 and @p2"
 
     ' year|quarter|strCols of symbol @p0's statements where strCond, oldest first.
     Private Function Fin(ByVal strCols As String, ByVal strCond As String, ByVal ParamArray args() As Object) As String
@@ -1431,26 +1431,26 @@ Public Class BizDAL
 
     ' The last intYears years' statements: whole years or quarters.
     Public Function GetShortFinancial(ByVal strSymbol As String, ByVal intYears As Integer, ByVal blnQuarter As Boolean) As String
-        Return Fin(STATEMENT, "(quarter > 0) = @p1 and year > (select max(year) from tbl_financial where symbol = @p0) - @p2", strSymbol, blnQuarter, intYears)
+        Return Fin(StatementCols, "(quarter > 0) = @p1 and year > (select max(year) from tbl_financial where symbol = @p0) - @p2", strSymbol, blnQuarter, intYears)
     End Function
 
     ' Statements from year|quarter to year|quarter (quarter 0: whole years).
     Public Function GetShortFinDetail(ByVal strSymbol As String, ByVal strFromYear As String, ByVal strFromQuarter As String, ByVal strToYear As String, ByVal strToQuarter As String, ByVal Key As String) As String
         KeepLogUserInterestSymbol(Key, FeatureType.ShortFinancialAnalysis, strSymbol)
-        Return Fin(STATEMENT, "year * 10 + quarter between @p1 * 10 + @p2 and @p3 * 10 + @p4 and (quarter > 0) = (@p2 > 0)", strSymbol, strFromYear, strFromQuarter, strToYear, strToQuarter)
+        Return Fin(StatementCols, "year * 10 + quarter between @p1 * 10 + @p2 and @p3 * 10 + @p4 and (quarter > 0) = (@p2 > 0)", strSymbol, strFromYear, strFromQuarter, strToYear, strToQuarter)
     End Function
 
     Public Function GetShortFinancialQuarter(ByVal strSymbol As String, ByVal strYear As String, ByVal strQuarter As String) As String
-        Return Fin(STATEMENT, "year = @p1 and quarter = @p2", strSymbol, strYear, strQuarter)
+        Return Fin(StatementCols, "year = @p1 and quarter = @p2", strSymbol, strYear, strQuarter)
     End Function
 
     Public Function GetShortFinancialQuarterOfYear(ByVal strSymbol As String, ByVal strYear As String) As String
-        Return Fin(STATEMENT, "year = @p1 and quarter > 0", strSymbol, strYear)
+        Return Fin(StatementCols, "year = @p1 and quarter > 0", strSymbol, strYear)
     End Function
 
     ' A year's statement ("" = latest) with current price, P/E, P/BV, % net margin.
     Public Function GetFundamental(ByVal strSymbol As String, ByVal strYear As String) As String
-        Return Fin(STATEMENT & ", @p2, round(@p2 / eps, 2), round(@p2 / book_value, 2), round(net_profit * 100 / revenue, 2)", "quarter = 0 and year = ifnull(nullif(@p1, ''), (select max(year) from tbl_financial where symbol = @p0 and quarter = 0))", strSymbol, strYear, LastPrice(strSymbol))
+        Return Fin(StatementCols & ", @p2, round(@p2 / eps, 2), round(@p2 / book_value, 2), round(net_profit * 100 / revenue, 2)", "quarter = 0 and year = ifnull(nullif(@p1, ''), (select max(year) from tbl_financial where symbol = @p0 and quarter = 0))", strSymbol, strYear, LastPrice(strSymbol))
     End Function
 
     Public Function GetFundamentalInformation(ByVal strSymbol As String) As String
@@ -1458,7 +1458,7 @@ Public Class BizDAL
     End Function
 
     Public Function GetNetProfit(ByVal strSymbol As String, ByVal strFromYear As String, ByVal strToYear As String) As String
-        Return Fin("net_profit", YEARS, strSymbol, strFromYear, strToYear)
+        Return Fin("net_profit", YearsWhere, strSymbol, strFromYear, strToYear)
     End Function
 
     Public Function GetNetProfit_FiscalYearEnd_4_2_5_Up(ByVal strSymbol As String, ByVal strFromYear As String, ByVal strToYear As String) As String
@@ -1467,15 +1467,15 @@ Public Class BizDAL
 
     ' Net profit with the company's fiscal year end.
     Public Function GetNetProfit_Support_FiscalYearEnd(ByVal strSymbol As String, ByVal strFromYear As String, ByVal strToYear As String) As String
-        Return Fin("net_profit, (select fiscal_year_end from tbl_company where symbol = @p0)", YEARS, strSymbol, strFromYear, strToYear)
+        Return Fin("net_profit, (select fiscal_year_end from tbl_company where symbol = @p0)", YearsWhere, strSymbol, strFromYear, strToYear)
     End Function
 
     Public Function GetRevenue(ByVal strSymbol As String, ByVal strFromYear As String, ByVal strToYear As String) As String
-        Return Fin("revenue", YEARS, strSymbol, strFromYear, strToYear)
+        Return Fin("revenue", YearsWhere, strSymbol, strFromYear, strToYear)
     End Function
 
     Public Function GetPercentNetProfitMargin(ByVal strSymbol As String, ByVal strFromYear As String, ByVal strToYear As String) As String
-        Return Fin("revenue, net_profit, round(net_profit * 100 / revenue, 2)", YEARS, strSymbol, strFromYear, strToYear)
+        Return Fin("revenue, net_profit, round(net_profit * 100 / revenue, 2)", YearsWhere, strSymbol, strFromYear, strToYear)
     End Function
 
     ' ROE %, ROA %, debt to equity and % net profit margin of a statement.
@@ -1516,7 +1516,7 @@ Public Class BizDAL
             dicClose(r(0)) = r(1)
         Next
         Dim lst As New List(Of Double())
-        For Each r In GetList("PSIMS", "select year, eps, book_value from tbl_financial where symbol = @p0 and quarter = 0 and " & YEARS, strSymbol, strFromYear, strToYear)
+        For Each r In GetList("PSIMS", "select year, eps, book_value from tbl_financial where symbol = @p0 and quarter = 0 and " & YearsWhere, strSymbol, strFromYear, strToYear)
             Dim c As Double
             If dicClose.TryGetValue(r(0), c) Then lst.Add({r(0), c, If(Val(r(1)) = 0, Double.NaN, c / Val(r(1))), If(Val(r(2)) = 0, Double.NaN, c / Val(r(2)))})
         Next

@@ -582,7 +582,7 @@ Public Class Service
                                     str = _biz.GetGraphNormalData_ImproveCache(vValue(0), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, blnLogUsageGraphIsSupport, blnIsGetData_VPD, bIsUseSymbolPicker, blnIsSupportCreditBalance, blnIsRunHnxFromMTR, blnIsRunTrnFromMTR)
                                 Else
                                     Dim ChangeTime As String = Now.ToString("HHmmss")
-                                    If (CDbl(ChangeTime) >= CDbl("100000")) AndAlso (CDbl(ChangeTime) <= CDbl("170000")) Then
+                                    If (CDbl(ChangeTime) >= 100000) AndAlso (CDbl(ChangeTime) <= 170000) Then
                                         str = _biz.GetGraphNormalDummyData(vValue(0).Trim.ToUpper, vValue(3))
                                     Else
                                         str = _biz.GetGraphNormalData_ImproveCacheDummy(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, blnLogUsageGraphIsSupport, False)
@@ -762,7 +762,7 @@ Public Class Service
                                     str = _biz.GetGraphNormalData_ImproveCache(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, blnLogUsageGraphIsSupport, blnIsGetData_VPD, bIsUseSymbolPicker, blnIsSupportCreditBalance, blnIsRunHnxFromMTR, blnIsRunTrnFromMTR)
                                 Else
                                     Dim ChangeTime As String = Now.ToString("HHmmss")
-                                    If (CDbl(ChangeTime) >= CDbl("100000")) AndAlso (CDbl(ChangeTime) <= CDbl("170000")) Then
+                                    If (CDbl(ChangeTime) >= 100000) AndAlso (CDbl(ChangeTime) <= 170000) Then
                                         str = _biz.GetGraphNormalDummyData(vValue(0).Trim.ToUpper, vValue(3))
                                     Else
                                         str = _biz.GetGraphNormalData_ImproveCacheDummy(UCase(vValue(0)), vValue(1), vValue(2), vValue(3), strSector, strnumseq, strnumrecord, intGroup, blnIscharURL, IsHTMLLastUpdated, blnIsHTMLquoteData, blnIsHTMLGraphData, blnIsHTMLNewsData, blnIsHTMLNewsData_abstract, Key, blnIsEncode, blnIsDisplaySymbol, IsGraphLog, strStartDate, strEndDate, blnIsCompare, blnIsUseMainIndex, blnIsUseLastDateAsEndDate, blnIsSET100_50, blnIsNewMarket, blnIsExtraFlag, strNumDayBack, blnLogUsageGraphIsSupport, False)
