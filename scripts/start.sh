@@ -38,7 +38,7 @@ NGINX
 MONO_IOMAP=all nohup fastcgi-mono-server4 /applications=/:$SRC /socket=tcp:127.0.0.1:$FCGI_PORT > /tmp/backend-$PORT.log 2>&1 &
 nginx -c $CONF
 for i in $(seq 60); do
-  curl -sf -d "Key=k&Cmd=200&Param=" http://127.0.0.1:$PORT/Service.asmx/ReturnValue >/dev/null && break
+  curl -sf -d "Key=backend&Cmd=200&Param=" http://127.0.0.1:$PORT/Service.asmx/ReturnValue >/dev/null && break
   sleep 2
 done
 echo "serving http://127.0.0.1:$PORT/Service.asmx (log: /tmp/backend-$PORT.log)"

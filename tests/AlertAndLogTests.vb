@@ -1,9 +1,9 @@
 Public Class AlertAndLogTests
-    Private ReadOnly k As String = "PK" & Guid.NewGuid().ToString("N")
+    Private ReadOnly strKey As String = "PK" & Guid.NewGuid().ToString("N")
 
-    ' A command sent with the key k by the web session of puser1, which the test opens.
+    ' A command sent with the key strKey by the web session of puser1, which the test opens.
     Private Function H5(ByVal strCmd As String, ByVal strParam As String) As String
-        Return Html5("PUser1", "pweb1", strCmd, strParam, k)
+        Return Html5("PUser1", "pweb1", strCmd, strParam, strKey)
     End Function
 
     <Fact>
@@ -27,11 +27,11 @@ Public Class AlertAndLogTests
         Dim strToday = Now.ToString("yyyy-MM-dd")
         Sql("html5", "replace into tbl_trans_authentication values ('puser1', 'pweb1')")
         H5("078", "PSYM1|2020|2020")
-        Assert.Contains(k & "|DividendAnalysis|PSYM1|" & strToday, H5("0146", strToday))
+        Assert.Contains(strKey & "|DividendAnalysis|PSYM1|" & strToday, H5("0146", strToday))
         H5("0136", "MACD")
-        Assert.Contains(k & "|MACD|" & strToday, H5("0147", strToday))
+        Assert.Contains(strKey & "|MACD|" & strToday, H5("0147", strToday))
         Assert.True(CInt(H5("0048", "")) >= 5)
-        Assert.Equal("5", Sql("newcustomer", "select count(*) from tbl_log_request where key_auth = '" & k & "'"))
+        Assert.Equal("5", Sql("newcustomer", "select count(*) from tbl_log_request where key_auth = '" & strKey & "'"))
     End Sub
 
     <Fact>
@@ -39,7 +39,7 @@ Public Class AlertAndLogTests
         Sql("html5", "replace into tbl_trans_authentication values ('puser1', 'pweb1')")
         Assert.Equal("1", H5("HTML097", "x|y"))
         Dim strFile = IO.Path.Combine(IO.Path.GetTempPath(), "cassandra-127.0.0.1", "log_request")
-        Assert.Contains(String.Join(vbTab, k, "puser1", "HTML097", "x|y"), IO.File.ReadAllText(strFile))
+        Assert.Contains(String.Join(vbTab, strKey, "puser1", "HTML097", "x|y"), IO.File.ReadAllText(strFile))
     End Sub
 
     <Fact>

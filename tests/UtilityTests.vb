@@ -50,7 +50,7 @@ Public Class UtilityTests
 
     <Fact>
     Public Sub ThemeFileByteForByteAndNoneOutsideItsFolder()
-        Assert.Equal("<theme name=""BTheme""/>", Bytes("GetThemeBinaryFile", "NameTheme", "BTheme"))
+        Assert.Equal("<theme name=""Default""/>", Bytes("GetThemeBinaryFile", "NameTheme", "Default"))
         Assert.DoesNotContain("appSettings", Bytes("GetPictureBinaryFile", "NamePicture", "../web.config"))
     End Sub
 End Class
